@@ -1,0 +1,52 @@
+Partial Public Class frmMain
+    Inherits DevComponents.DotNetBar.Office2007Form
+
+    Friend WithEvents mnuDelete As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator2 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuExit As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuFind As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator5 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuRemove As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuContents As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuRHContext As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents mnuRHOpen As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripMenuItem1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuRHNew As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuRHEdit As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuRHDelete As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator6 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuSelectAll As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator7 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuRHFind As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents FolderBrowserDialog1 As System.Windows.Forms.FolderBrowserDialog
+    Private WithEvents barStatus As DevComponents.DotNetBar.Bar
+    Friend WithEvents ComponentList As cwLibrary.xListView
+    Friend WithEvents ColumnHeader1 As System.Windows.Forms.ColumnHeader
+    Friend WithEvents ColumnHeader2 As System.Windows.Forms.ColumnHeader
+    Friend WithEvents ColumnHeader3 As System.Windows.Forms.ColumnHeader
+    Friend WithEvents ColumnHeader4 As System.Windows.Forms.ColumnHeader
+    Friend WithEvents ColumnHeader5 As System.Windows.Forms.ColumnHeader
+    Friend WithEvents ToolTip1 As System.Windows.Forms.ToolTip
+    Friend WithEvents SplitContainerMain As System.Windows.Forms.SplitContainer
+    Friend WithEvents ImageList1 As System.Windows.Forms.ImageList
+    Friend WithEvents ToolStripSeparator3 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents mnuImportData As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuExport As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuFromText As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuFromDB As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuToText As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuToDB As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents mnuAddExisting As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator8 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents ctlComponent As cwPropertiesCtl.ctlComponent
+    Private WithEvents TabItem2 As DevComponents.DotNetBar.TabItem
+    Private WithEvents TabItem1 As DevComponents.DotNetBar.TabItem
+    Private WithEvents lblCount As DevComponents.DotNetBar.LabelItem
+    Private WithEvents lblFeedback As DevComponents.DotNetBar.LabelItem
+    Friend WithEvents componentsSearchBox As cwLibrary.DelayTextBox
+    Friend WithEvents btnClearComponentSearch As System.Windows.Forms.Button
+    Friend WithEvents PictureSearch As System.Windows.Forms.PictureBox
+    Friend WithEvents mnuRMBSearchBox As System.Windows.Forms.ContextMenuStrip
+    Friend WithEvents mnuUndoText As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator4 As System.Windows.Forms.ToolStripSeparator
+End Class

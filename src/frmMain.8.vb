@@ -1,0 +1,333 @@
+Partial Public Class frmMain
+  Inherits DevComponents.DotNetBar.Office2007Form
+
+  Public Delegate Sub LibraryInfoChangedEventHandler()
+
+
+  '''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
+  ' Remove and create filter combo boxes
+  '''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
+  Private Sub DeleteColumnAndCreateFilterControls(ByVal oldHeader As ColumnHeader, ByVal newHeader As ColumnHeader)
+    Try
+      Dim cbBox As ComboBox
+      Dim btn As Button
+
+      ComponentList.Columns.Remove(oldHeader)
+      ' Name is kept equal to Tag ("cbFilter_" plus the header text), so RemoveByKey finds the
+      ' panel control and the Tag lookup finds the list entry.
+      If SplitContainerMain.Panel1.Controls.ContainsKey("cbFilter_" & oldHeader.Text) Then
+        SplitContainerMain.Panel1.Controls.RemoveByKey("cbFilter_" & oldHeader.Text)
+      End If
+      If SplitContainerMain.Panel1.Controls.ContainsKey("btnFilter_" & oldHeader.Text) Then
+        SplitContainerMain.Panel1.Controls.RemoveByKey("btnFilter_" & oldHeader.Text)
+      End If
+      If SplitContainerMain.Panel1.Controls.ContainsKey("btnClearFilter_" & oldHeader.Text) Then
+        SplitContainerMain.Panel1.Controls.RemoveByKey("btnClearFilter_" & oldHeader.Text)
+      End If
+
+      ' i ends as the combo's index and is reused below, so the new filter button and clear button
+      ' take the same slot as the new combo.
+      Dim i As Integer = -1
+      For Each cb As ComboBox In cbBoxControls
+        i += 1
+        If cb.Tag.Equals("cbFilter_" & oldHeader.Text) Then
+          ' The list is changed while being enumerated, so the loop must leave at once with Exit
+          ' For; the next MoveNext of the ArrayList enumerator would throw.
+          cbBoxControls.Remove(cb)
+          cbBox = New ComboBox
+          cbBox.Name = "cbFilter_" & newHeader.Text
+          cbBox.Tag = "cbFilter_" & newHeader.Text
+          ' The new combo starts disabled and hidden. It is only placed on Panel1 by
+          ' SetFilterControlPositionsAfterHScroll.
+          cbBox.Enabled = False
+          cbBox.DropDownStyle = ComboBoxStyle.DropDownList
+          cbBox.Hide()
+          AddHandler cbBox.SelectedIndexChanged, AddressOf FilterComboBox_SelectedIndexChanged
+          cbBoxControls.Insert(i, cbBox)
+          Exit For
+        End If
+      Next
+
+      For Each b As Button In filterBtnControls
+        If b.Tag.Equals("btnFilter_" & oldHeader.Text) Then
+          filterBtnControls.Remove(b)
+          btn = New Button
+          btn.Name = "btnFilter_" & newHeader.Text
+          btn.Tag = "btnFilter_" & newHeader.Text
+          btn.Width = 11
+          btn.Height = 11
+          btn.FlatStyle = FlatStyle.Flat
+          btn.FlatAppearance.BorderSize = 0
+          btn.BackColor = Color.Transparent
+          btn.BackgroundImage = My.Resources.resImages.filter_11x11
+          btn.BackgroundImageLayout = ImageLayout.None
+          btn.ImageAlign = ContentAlignment.MiddleCenter
+          btn.BringToFront()
+          AddHandler btn.Click, AddressOf FilterButton_Click
+          filterBtnControls.Insert(i, btn)
+          Exit For
+        End If
+      Next
+
+      For Each b As Button In clearFilterBtnControls
+        If b.Tag.Equals("btnClearFilter_" & oldHeader.Text) Then
+          clearFilterBtnControls.Remove(b)
+          btn = New Button
+          btn.Name = "btnClearFilter_" & newHeader.Text
+          btn.Tag = "btnClearFilter_" & newHeader.Text
+          btn.Width = 16
+          btn.Height = 16
+          btn.FlatStyle = FlatStyle.Flat
+          btn.FlatAppearance.BorderSize = 0
+          btn.BackColor = Color.Transparent
+          btn.BackgroundImage = My.Resources.resImages.Close_16x16
+          btn.BackgroundImageLayout = ImageLayout.None
+          btn.ImageAlign = ContentAlignment.MiddleCenter
+          btn.Hide()
+          AddHandler btn.Click, AddressOf ClearFilterButton_Click
+          clearFilterBtnControls.Insert(i, btn)
+          Exit For
+        End If
+      Next
+
+    Catch ex As Exception
+      MessageBox.Show(ex.ToString)
+    End Try
+  End Sub
+
+
+  ' ======================================================================================
+  ' set the positions of filter controls after H-Scroll
+  ' ======================================================================================
+  Private Sub SetFilterControlPositionsAfterHScroll(ByVal scrollPos As Integer)
+    ' Needs at least one column, because colHeaders(0) is read before the Try. Every entry in
+    ' cbBoxControls also needs a column at the same index.
+    Dim colHeaders As System.Windows.Forms.ListView.ColumnHeaderCollection = ComponentList.Columns
+    Dim cbBoxWidth As Integer = colHeaders(0).Width
+    Dim b As Rectangle = SplitContainerMain.Panel1.Bounds
+
+    Try
+      For i As Integer = 0 To (cbBoxControls.Count - 1)
+        Dim cbBox As ComboBox = cbBoxControls.Item(i)
+        Dim filterButton As Button = filterBtnControls.Item(i)
+        Dim clearFilterButton As Button = clearFilterBtnControls.Item(i)
+
+        If i = 0 Then
+          ' Positions are pixels shifted left by the scroll offset, so the controls stay aligned
+          ' with their column headers.
+          cbBox.Location = New Point(b.X + 8 - scrollPos, b.Y + 3)
+          cbBox.Width = colHeaders(i).Width - 25
+          SplitContainerMain.Panel1.Controls.Add(cbBox)
+
+          filterButton.Location = New Point(colHeaders(i).Width - 11 - scrollPos, b.Y + 32)
+          SplitContainerMain.Panel1.Controls.Add(filterButton)
+          filterButton.BringToFront()
+
+          clearFilterButton.Location = New Point(colHeaders(i).Width - 16 - scrollPos, b.Y + 6)
+          SplitContainerMain.Panel1.Controls.Add(clearFilterButton)
+        Else
+          Dim ii As Integer = 0
+          Dim offset As Integer = 0
+          Dim width As Integer = 0
+          ' offset is the left edge of column i, the sum of the widths before it. Example: widths
+          ' 100 and 150 give offset 100 for i = 1, so the combo sits at b.X + 108 - scrollPos with
+          ' width 125.
+          While ii < i
+            offset += colHeaders(ii).Width
+            ii += 1
+          End While
+
+          cbBox.Location = New Point(b.X + offset + 8 - scrollPos, b.Y + 3)
+          cbBox.Width = colHeaders(i).Width - 25
+          SplitContainerMain.Panel1.Controls.Add(cbBox)
+
+          ii = 0
+          ' width is the right edge of column i, the sum up to and including it. With widths 100
+          ' and 150 it is 250, so the filter button sits at b.X + 239 and the clear button at b.X
+          ' + 234.
+          While ii <= i
+            width += colHeaders(ii).Width
+            ii += 1
+          End While
+          filterButton.Location = New Point(b.X + width - 11 - scrollPos, b.Y + 32)
+          SplitContainerMain.Panel1.Controls.Add(filterButton)
+          filterButton.BringToFront()
+
+          clearFilterButton.Location = New Point(b.X + width - 16 - scrollPos, b.Y + 6)
+          SplitContainerMain.Panel1.Controls.Add(clearFilterButton)
+        End If
+      Next
+
+    Catch ex As Exception
+      MessageBox.Show(ex.ToString)
+    End Try
+  End Sub
+
+
+  Private Sub ComponentList_HScroll(ByVal sender As Object, ByVal e As System.EventArgs) Handles ComponentList.HScroll
+    Dim scrollPos As Integer = 0
+    scrollPos = ComponentList.HScrollPos
+
+    SetFilterControlPositionsAfterHScroll(scrollPos)
+    ' Keeps the add-column button above the filter controls it may overlap.
+    btnAddNewPropertyColumn.BringToFront()
+
+  End Sub
+
+
+  Private Sub SplitContainerMain_Panel1_Resize(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SplitContainerMain.Resize
+    Dim scrollPos As Integer = 0
+    scrollPos = ComponentList.HScrollPos
+
+    SetFilterControlPositionsAfterHScroll(scrollPos)
+    btnAddNewPropertyColumn.BringToFront()
+  End Sub
+
+
+  Private Sub frmMain_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
+    Dim scrollPos As Integer = 0
+    scrollPos = ComponentList.HScrollPos
+
+    SetFilterControlPositionsAfterHScroll(scrollPos)
+    btnAddNewPropertyColumn.BringToFront()
+  End Sub
+
+
+End Class
+
+
+' #######################################################################################################
+' xListView Klasse erweitern, um einen eigene Event bereitzustellen. 
+' -> Hscroll per Maus oder Cursors Pfeil nach links bzw. rechts
+' -> Vscroll per Scrollbalken
+' #######################################################################################################
+Public Class xListView
+  Inherits ListView
+
+  Public Event HScroll(ByVal sender As Object, ByVal e As System.EventArgs)
+  Public Event VScroll(ByVal sender As Object, ByVal e As System.EventArgs)
+
+  'Declare DLL Functions to Handle Scroll Position on the ListView
+  Private Declare Function GetScrollPos Lib "user32.dll" (ByVal hwnd As IntPtr, ByVal nBar As Integer) As Integer
+  Private Declare Function SetScrollPos Lib "user32.dll" (ByVal hWnd As IntPtr, ByVal nBar As Integer, ByVal nPos As Integer, ByVal bRedraw As Boolean) As Integer
+
+  'Declare Constants
+  Const SB_HORZ As Integer = &H0
+  Const SB_VERT As Integer = &H1
+  Const WM_HSCROLL As Integer = &H114
+  Const WM_VSCROLL As Integer = &H115
+  Const WM_MOUSEWHEEL As Integer = &H20A
+  Const WM_KEYDOWN As Integer = &H100
+
+  'XListView Control Events
+  Protected Sub OnHScroll()
+    RaiseEvent HScroll(Me, EventArgs.Empty)
+  End Sub
+
+  Protected Sub OnVScroll()
+    RaiseEvent VScroll(Me, EventArgs.Empty)
+  End Sub
+
+  'Receive and Set the Horizontal Scroll Position of the ListView
+  Public Property HScrollPos() As Integer
+    Get
+      ' The value is subtracted from pixel positions, so it is used as a pixel offset.
+      Return GetScrollPos((Me.Handle), SB_HORZ)
+    End Get
+    Set(ByVal Value As Integer)
+      SetScrollPos((Me.Handle), SB_HORZ, Value, True)
+    End Set
+  End Property
+
+  'Receive and Set the Vertical Scroll Position of the ListView
+  Public Property VScrollPos() As Integer
+    Get
+      Return GetScrollPos((Me.Handle), SB_VERT)
+    End Get
+    Set(ByVal Value As Integer)
+      SetScrollPos((Me.Handle), SB_VERT, Value, True)
+    End Set
+  End Property
+
+  Protected Overrides Sub WndProc(ByRef m As System.Windows.Forms.Message)
+    Dim KeyPress As Integer
+
+    ' The base handles the message first, so HScrollPos already holds the new position when the
+    ' event is raised.
+    MyBase.WndProc(m)
+
+    'Look for Horizontal Scroll or Mouse Wheel Event and Raise a Custom Event
+    If m.Msg = WM_HSCROLL Or m.Msg = WM_MOUSEWHEEL Then
+      OnHScroll()
+    End If
+
+    'Look for Horizontal movement with Cursor Keys
+    If m.Msg = WM_KEYDOWN Then
+      ' WParam holds the virtual key code. Left and Right raise HScroll on every key down, even
+      ' when the view does not move.
+      KeyPress = m.WParam.ToInt32
+
+      Select Case KeyPress
+        Case Keys.Left    'Cursor Key = Left
+          OnHScroll()
+        Case Keys.Right   'Cursor Key = Right
+          OnHScroll()
+      End Select
+
+    End If
+
+    'Look for Vertical Scroll
+    If m.Msg = WM_VSCROLL Then
+      OnVScroll()
+    End If
+  End Sub
+
+End Class
+
+
+Friend Class ListViewCompare
+  Implements IComparer
+  Private m_ColumnNumber As Integer
+  Private m_SortOrder As SortOrder
+
+  Public Sub New(ByVal column_number As Integer, ByVal sort_order As SortOrder)
+    ' Initialize the column number and sort order.
+    m_ColumnNumber = column_number
+    m_SortOrder = sort_order
+  End Sub
+
+  ' Compare the items in the appropriate column
+  ' for objects x and y.
+  Public Function Compare(ByVal x As Object, ByVal y As Object) As Integer _
+  Implements System.Collections.IComparer.Compare
+    ' DirectCast throws if the items are not ListViewItem.
+    Dim item_x As ListViewItem = DirectCast(x, ListViewItem)
+    Dim item_y As ListViewItem = DirectCast(y, ListViewItem)
+
+    Dim string_x As String
+    ' A missing subitem counts as "", so short rows sort first when ascending.
+    If (item_x.SubItems.Count <= m_ColumnNumber) Then
+      string_x = ""
+    Else
+      string_x = item_x.SubItems(m_ColumnNumber).Text
+    End If
+
+    Dim string_y As String
+    If (item_y.SubItems.Count <= m_ColumnNumber) Then
+      string_y = ""
+    Else
+      string_y = item_y.SubItems(m_ColumnNumber).Text
+    End If
+
+    Dim result As Integer
+    ' Any order other than Ascending, None included, sorts descending by swapping the arguments.
+    If m_SortOrder = SortOrder.Ascending Then
+      ' This is a text comparison, so "10" sorts before "9".
+      result = String.Compare(string_x, string_y)
+    Else
+      result = String.Compare(string_y, string_x)
+    End If
+
+    Return result
+  End Function
+End Class
