@@ -106,3 +106,37 @@ Partial Public Class frmMain
         End Try
     End Sub
 End Class
+
+Partial Public Class frmMain
+
+    Private Sub RefreshComponentListItem(ByVal item As ListViewItem, ByVal component As cwUDTDEF.clsComponent, ByVal checkPaths As Boolean)
+    End Sub
+
+    Private Sub SortColumns(ByVal column As Integer)
+    End Sub
+
+    Private Sub EnableEditWindow(ByVal enable As Boolean)
+    End Sub
+
+    Private Sub ShowDetails()
+    End Sub
+
+    Private Sub ComponentList_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs) Handles ComponentList.SelectedIndexChanged
+    End Sub
+
+    Private Sub UpdateDatabase(ByVal component As cwUDTDEF.clsComponent)
+    End Sub
+
+    Private Function UpdateCustomProperties(ByVal component As cwUDTDEF.clsComponent) As Integer
+    End Function
+
+    Private Sub SaveChangesToCurrentSelectedItem()
+    End Sub
+
+    Private Sub OpenComponent()
+    End Sub
+
+    Private Sub DeleteSelectedComponents()
+    End Sub
+
+End Class

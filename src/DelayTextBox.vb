@@ -1,0 +1,4 @@
+Public Class DelayTextBox
+    Inherits TextBox
+    Public Property Delay As Integer
+End Class

@@ -1,0 +1,5 @@
+Namespace Global.cwSetupWizardGui
+    Public Class compWizForm
+        Inherits cwLibrary.frmImportPart
+    End Class
+End Namespace

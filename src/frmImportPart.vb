@@ -1,0 +1,3 @@
+Public Class frmImportPart
+    Inherits Form
+End Class
