@@ -47,14 +47,14 @@ Partial Public Class frmMain
     End Sub
 
     Private Sub mnuRHOpen_Click(ByVal sender As System.Object, _
-                            ByVal e As System.EventArgs) Handles mnuRHOpen.Click
+                            ByVal e As System.EventArgs) Handles mnuRHOpen.Click, mnuOpen.Click
 
         OpenComponent()
 
     End Sub
 
     Private Sub mnuRHNew_Click(ByVal sender As System.Object, _
-                            ByVal e As System.EventArgs) Handles mnuRHNew.Click
+                            ByVal e As System.EventArgs) Handles mnuRHNew.Click, mnuNew.Click
 
         ' AddMode and EditMode are kept mutually exclusive, and the control is cleared so a new
         ' component starts empty.
@@ -66,7 +66,7 @@ Partial Public Class frmMain
     End Sub
 
     Private Sub mnuRHEdit_Click(ByVal sender As System.Object, _
-                            ByVal e As System.EventArgs) Handles mnuRHEdit.Click
+                            ByVal e As System.EventArgs) Handles mnuRHEdit.Click, mnuEdit.Click
 
         AddMode = False
         EditMode = True
@@ -75,7 +75,7 @@ Partial Public Class frmMain
     End Sub
 
     Private Sub mnuRHDelete_Click(ByVal sender As System.Object, _
-                            ByVal e As System.EventArgs) Handles mnuRHDelete.Click
+                            ByVal e As System.EventArgs) Handles mnuRHDelete.Click, mnuDelete.Click
 
         DeleteSelectedComponents()
 
@@ -91,7 +91,7 @@ Partial Public Class frmMain
         Me.Cursor = Cursors.Default
     End Sub
 
-    Private Sub mnuRHFind_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuRHFind.Click
+    Private Sub mnuRHFind_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles mnuRHFind.Click, mnuFind.Click
 
         Try
             ' The find dialog receives the current list on each call, so it searches what is shown

@@ -105,38 +105,230 @@ Partial Public Class frmMain
             MyBase.Dispose(disposing)
         End Try
     End Sub
-End Class
 
-Partial Public Class frmMain
+#Region "Component list and panel"
 
+    ''' <summary>
+    ''' Fills one row from a component: Name, PartNumber, DeviceClass, the height as the component
+    ''' holds it, the height in display units, then each added column by its heading. The icon is
+    ''' electrical (0-3) or mechanical (4-7): normal, model file missing (only when checkPaths),
+    ''' no model file at all.
+    ''' </summary>
     Private Sub RefreshComponentListItem(ByVal item As ListViewItem, ByVal component As cwUDTDEF.clsComponent, ByVal checkPaths As Boolean)
+        item.SubItems.Clear()
+        item.Text = component.Name
+        item.SubItems.Add(component.PartNumber)
+        item.SubItems.Add(component.DeviceClass)
+        item.SubItems.Add(component.Height.ToString)
+        item.SubItems.Add((component.Height / 1000 / ScaleFactor).ToString)
+        For column As Integer = 5 To ComponentList.Columns.Count - 1
+            item.SubItems.Add(GetUpdatedValueForSubitem(ComponentList.Columns(column).Text, CInt(component.ID)))
+        Next
+        item.Tag = component.ID
+
+        item.ImageIndex = If(component.Type = cwUDTDEF.cwComponentType.ctELEC_COMP, 0, 4)
+        If component.FileName = "" Then
+            item.ImageIndex += 2
+        ElseIf checkPaths AndAlso Not System.IO.File.Exists(component.CADPath) Then
+            item.ImageIndex += 1
+        End If
     End Sub
 
     Private Sub SortColumns(ByVal column As Integer)
+        SortingColumn = ComponentList.Columns(column)
+        ComponentList.ListViewItemSorter = New ListViewCompare(column, If(SortAscending, SortOrder.Ascending, SortOrder.Descending))
+        ComponentList.Sort()
     End Sub
 
+    ''' <summary>
+    ''' The panel is editable only while a component is added or edited.
+    ''' </summary>
     Private Sub EnableEditWindow(ByVal enable As Boolean)
+        ctlComponent.EnableEditing(enable)
+        ctlComponent.EnableEditPropertyButton(Not enable AndAlso ComponentList.SelectedItems.Count > 0)
     End Sub
 
+    ''' <summary>
+    ''' Shows the first selected row's component in the panel and its position in the status bar.
+    ''' </summary>
     Private Sub ShowDetails()
+        If ComponentList.SelectedItems.Count = 0 Then Exit Sub
+        firstSelectedListViewItem = ComponentList.SelectedItems(0)
+        lblCount.Text = (firstSelectedListViewItem.Index + 1) & "/" & ComponentList.Items.Count
+        Dim component As cwUDTDEF.clsComponent = objDatabase.GetComponent(CInt(firstSelectedListViewItem.Tag))
+        If component Is Nothing Then Exit Sub
+        Text = AppName & " " & cwLanguage.clsLanguage.langStr(333) & " - " & component.Name
+        ctlComponent.ShowComponent(component)
     End Sub
 
+    ''' <summary>
+    ''' Choosing another row ends an Add or Edit without saving it.
+    ''' </summary>
     Private Sub ComponentList_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs) Handles ComponentList.SelectedIndexChanged
+        If ComponentList.SelectedItems.Count = 0 Then Exit Sub
+        If AddMode Or EditMode Then
+            AddMode = False
+            EditMode = False
+            EnableEditWindow(False)
+        End If
+        ShowDetails()
     End Sub
 
+    ''' <summary>
+    ''' Saves the panel's component: new in AddMode, over the selected one in EditMode.
+    ''' </summary>
     Private Sub UpdateDatabase(ByVal component As cwUDTDEF.clsComponent)
+        If AddMode Then
+            component.ID = ""
+            objDatabase.SaveComponent(component)
+        ElseIf EditMode AndAlso firstSelectedListViewItem IsNot Nothing Then
+            component.ID = CStr(firstSelectedListViewItem.Tag)
+            objDatabase.SaveComponent(component)
+        End If
+        AddMode = False
+        EditMode = False
+        EnableEditWindow(False)
+        objEditedComponent = Nothing
+        objComponentsFromDatabase = Nothing
     End Sub
 
+    ''' <summary>
+    ''' Writes the panel's changed custom values for a stored component and returns how many; -1
+    ''' for a component the library does not hold yet.
+    ''' </summary>
     Private Function UpdateCustomProperties(ByVal component As cwUDTDEF.clsComponent) As Integer
+        If component Is Nothing OrElse component.ID = "" Then Return -1
+        Dim written As Integer = 0
+        Dim values As Dictionary(Of String, String) = ctlComponent.GetCustomPropertyValues()
+        For Each kvp As KeyValuePair(Of Integer, String) In objDatabase.GetAllCustomProperties()
+            If values.ContainsKey(kvp.Value) AndAlso values(kvp.Value) <> objDatabase.GetCustomComponentPropertiesValue(CInt(component.ID), kvp.Key) Then
+                ctlComponent_SetNewCustomPropertValueInDatabase(values(kvp.Value), kvp.Key, kvp.Value)
+                written += 1
+            End If
+        Next
+        Return written
     End Function
 
     Private Sub SaveChangesToCurrentSelectedItem()
+        Dim component As cwUDTDEF.clsComponent = ctlComponent.GetComponent
+        UpdateCustomProperties(component)
+        UpdateDatabase(component)
+        RaiseEvent LibraryInfoChanged()
     End Sub
 
+    ''' <summary>
+    ''' Opens the selected component's model and configuration in the CAD system.
+    ''' </summary>
     Private Sub OpenComponent()
+        If ComponentList.SelectedItems.Count <> 1 Then Exit Sub
+        Dim component As cwUDTDEF.clsComponent = objDatabase.GetComponent(CInt(ComponentList.SelectedItems(0).Tag))
+        If component Is Nothing Then Exit Sub
+        If Not swCADFunc.clsSWFunc.Instance.OpenModel(component.CADPath, component.CADConfig) Then
+            MessageBoxEx.Show(cwLanguage.clsLanguage.langStr(3001, component.CADPath), AppName, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
+        End If
     End Sub
 
     Private Sub DeleteSelectedComponents()
+        If ComponentList.SelectedItems.Count = 0 Then Exit Sub
+        If MessageBoxEx.Show(cwLanguage.clsLanguage.langStr(3002, ComponentList.SelectedItems.Count), AppName, MessageBoxButtons.YesNo, MessageBoxIcon.Question) <> DialogResult.Yes Then Exit Sub
+        For Each item As ListViewItem In ComponentList.SelectedItems
+            objDatabase.DeleteComponent(CInt(item.Tag))
+        Next
+        LibraryChanged()
     End Sub
+
+    ''' <summary>
+    ''' The library changed under the list: the cached components go, the list is rebuilt with the
+    ''' filters still applied, and the caller is told.
+    ''' </summary>
+    Private Sub LibraryChanged()
+        objComponentsFromDatabase = Nothing
+        RebuildComponentListBasedOnFilters()
+        If ComponentList.Items.Count > 0 Then ComponentList.Items(0).Selected = True
+        RaiseEvent LibraryInfoChanged()
+    End Sub
+
+#End Region
+
+#Region "Menus"
+
+    Private Sub mnuExit_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuExit.Click
+        Close()
+    End Sub
+
+    Private Sub mnuFile_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuFile.Click
+        ShowContextMenuOnListView(ComponentList)
+        mnuOpen.Enabled = mnuRHOpen.Enabled
+        mnuEdit.Enabled = mnuRHEdit.Enabled
+        mnuDelete.Enabled = mnuRHDelete.Enabled
+    End Sub
+
+    ''' <summary>
+    ''' A right-click on the column headings shows the column menu for the column under the mouse
+    ''' instead of the component menu.
+    ''' </summary>
+    Private Sub mnuRHContext_Opening(ByVal sender As Object, ByVal e As CancelEventArgs) Handles mnuRHContext.Opening
+        Dim mouse As Point = ComponentList.PointToClient(Cursor.Position)
+        Dim headerBottom As Integer = If(ComponentList.TopItem Is Nothing, ComponentList.Font.Height + 8, ComponentList.TopItem.Bounds.Top)
+        If mouse.Y >= headerBottom Then
+            ShowContextMenuOnListView(ComponentList)
+            Exit Sub
+        End If
+        Dim right As Integer = -ComponentList.HScrollPos
+        For Each column As ColumnHeader In ComponentList.Columns
+            right += column.Width
+            If mouse.X < right Then
+                rightClickedColIndex = column.Index
+                e.Cancel = True
+                mnuColHeaderContext.Show(ComponentList, mouse)
+                Exit Sub
+            End If
+        Next
+        e.Cancel = True
+    End Sub
+
+    Private Sub mnuFromText_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuFromText.Click
+        If ImportFromFile() Then LibraryChanged()
+    End Sub
+
+    Private Sub mnuFromDB_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuFromDB.Click
+        If ImportFromDatabase() Then LibraryChanged()
+    End Sub
+
+    Private Sub mnuAddExisting_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuAddExisting.Click
+        If ImportFromFolder() Then LibraryChanged()
+    End Sub
+
+    Private Sub mnuToText_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuToText.Click
+        SaveDatabaseToTextfile()
+    End Sub
+
+    Private Sub mnuToDB_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuToDB.Click
+        SaveDatabase()
+    End Sub
+
+    ''' <summary>
+    ''' Removes the components whose model file is not found, after asking.
+    ''' </summary>
+    Private Sub mnuRemove_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuRemove.Click
+        Dim completed As Boolean
+        Dim removed As Integer = 0
+        If MessageBoxEx.Show(cwLanguage.clsLanguage.langStr(3003), AppName, MessageBoxButtons.YesNo, MessageBoxIcon.Question) <> DialogResult.Yes Then Exit Sub
+        For Each component As cwUDTDEF.clsComponent In objDatabase.GetAllComponents(completed)
+            If Not System.IO.File.Exists(component.CADPath) AndAlso objDatabase.DeleteComponent(CInt(component.ID)) Then removed += 1
+        Next
+        MessageBoxEx.Show(cwLanguage.clsLanguage.langStr(3004, removed), AppName, MessageBoxButtons.OK, MessageBoxIcon.Information)
+        LibraryChanged()
+    End Sub
+
+    Private Sub mnuContents_Click(ByVal sender As Object, ByVal e As EventArgs) Handles mnuContents.Click
+        Help.ShowHelp(Me, System.IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "help", "cwLibrary.htm"))
+    End Sub
+
+    Private Sub ComponentList_KeyDown(ByVal sender As Object, ByVal e As KeyEventArgs) Handles ComponentList.KeyDown
+        If e.KeyCode = Keys.Delete Then DeleteSelectedComponents()
+    End Sub
+
+#End Region
 
 End Class
