@@ -53,16 +53,24 @@ Public Module UI
 
     ''' <summary>Clicks the dialog's button with that caption (ignoring the access-key mark).</summary>
     Public Function Click(ByVal caption As String) As Action(Of Form)
-        Return Sub(dialog) Find(Of Button)(dialog, Function(b) b.Text.Replace("&", "") = caption).PerformClick()
+        Return Sub(dialog) Later(dialog, Sub() Find(Of Button)(dialog, Function(b) b.Text.Replace("&", "") = caption).PerformClick())
     End Function
+
+    ''' <summary>
+    ''' Runs an action from the dialog's message loop, so that a dialog it opens in turn is answered
+    ''' by the next tick.
+    ''' </summary>
+    Public Sub Later(ByVal dialog As Form, ByVal action As Action)
+        dialog.BeginInvoke(action)
+    End Sub
 
     ''' <summary>Types a full path into Mono's file dialog, picks the file type and confirms.</summary>
     Public Function ChooseFile(ByVal path As String, Optional ByVal filterIndex As Integer = 1) As Action(Of Form)
-        Return Sub(dialog)
+        Return Sub(dialog) Later(dialog, Sub()
                    Find(Of ComboBox)(dialog, Function(c) c.GetType() Is GetType(ComboBox) AndAlso c.DropDownStyle = ComboBoxStyle.DropDownList).SelectedIndex = filterIndex - 1
                    Find(Of ComboBox)(dialog, Function(c) c.GetType() Is GetType(ComboBox) AndAlso c.DropDownStyle = ComboBoxStyle.DropDown).Text = path
                    Find(Of Button)(dialog, Function(b) b.Text = "Open" OrElse b.Text = "Save").PerformClick()
-               End Sub
+               End Sub)
     End Function
 
     Public Function Find(Of T As Control)(ByVal parent As Control, ByVal match As Func(Of T, Boolean)) As T
@@ -75,8 +83,12 @@ Public Module UI
         Return Nothing
     End Function
 
+    ''' <summary>A member of the program's class (a WithEvents field is a property).</summary>
     Public Function Member(ByVal target As Object, ByVal name As String) As Object
-        Return target.GetType().GetField(name, BindingFlags.NonPublic Or BindingFlags.Instance Or BindingFlags.Public).GetValue(target)
+        Dim flags As BindingFlags = BindingFlags.NonPublic Or BindingFlags.Instance Or BindingFlags.Public
+        Dim prop As PropertyInfo = target.GetType().GetProperty(name, flags)
+        If prop IsNot Nothing Then Return prop.GetValue(target)
+        Return target.GetType().GetField(name, flags).GetValue(target)
     End Function
 
     Public Function CallMember(ByVal target As Object, ByVal name As String, ByVal ParamArray args() As Object) As Object
