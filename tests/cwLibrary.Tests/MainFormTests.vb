@@ -18,8 +18,8 @@ Public Class MainFormTests
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        UI.Answer()
-        If form IsNot Nothing Then form.Dispose()
+        UI.StopAnswering()
+        If form IsNot Nothing Then UI.Close(form)
     End Sub
 
     ''' <summary>Adds a component whose model file is file (in the test's folder) and returns its ID.</summary>
@@ -70,7 +70,7 @@ Public Class MainFormTests
         Add("A" & u)
         form = UI.OpenMain()
 
-        Assert.Equal({langStr(383), langStr(382), langStr(2125), langStr(337), langStr(337) & " (" & langStr(1014) & ")"}, List.Columns.Cast(Of ColumnHeader).Select(Function(c) c.Text).ToArray())
+        Assert.Equal({langStr(383), langStr(382), langStr(2125), langStr(337), langStr(337) & " (" & langStr(1014) & ")"}, List.Columns.Cast(Of ColumnHeader).Take(5).Select(Function(c) c.Text).ToArray())
         Assert.Equal(langStr(793), Ctl(Of ToolStripItem)("mnuFile").Text)
         Assert.Contains("A" & u, Rows())
         Assert.Equal(Rows().OrderBy(Function(r) r, StringComparer.CurrentCulture).ToList(), Rows())
@@ -194,6 +194,260 @@ Public Class MainFormTests
         Menu("mnuFind")
         Assert.Equal("F2" & u, List.SelectedItems.Cast(Of ListViewItem).Single().Text)
         Assert.Equal("F2" & u, Panel(Of TextBox)("txtName").Text)
+    End Sub
+
+    <Fact>
+    Public Sub TextImportReadsEveryLayoutOnceAndExportWritesTheRowsBack()
+        Dim csv As String = folder & "import.csv"
+        Dim xrf As String = folder & "import.xrf"
+        Dim exported As String = folder & "export.txt"
+        Dim full As String = "P20" & u & ",PN20,lib/,p20.prt,cfg,2.5,7,R,3,0,1.5,2.5,90,0.5,RES,desc,acme,sup,10k,0603"
+        File.WriteAllLines(csv, {"P5" & u & ",lib/,p5.prt,cfg,2.5", "P6" & u & ",lib/,p6.prt,cfg,2.5,2",
+                                 "P10" & u & ",PN10,lib/,p10.prt,cfg,2.5,7,R,3,0", "P13" & u & ",PN13,lib/,p13.prt,cfg,2.5,7,R,3,0,1.5,2.5,90",
+                                 "P14" & u & ",PN14,lib/,p14.prt,cfg,2.5,7,R,3,0,1.5,2.5,90,0.5", "P15" & u & ",PN15,lib/,p15.prt,cfg,2.5,7,R,3,0,1.5,2.5,90,0.5,RES",
+                                 full, "three,fields,only"})
+        File.WriteAllText(xrf, "x1" & u & "=lib\x1.prt|Top")
+        form = UI.OpenMain()
+
+        UI.Answer(UI.ChooseFile(csv), UI.Click("Yes"), UI.Click("OK"))
+        Menu("mnuFromText")
+        Assert.Equal(langStr(351, 8, 7, 0), UI.Messages.Last())
+        Assert.Equal("acme", db.GetComponentPropertiesValue(CInt(Stored("P20" & u).ID), db.GetAllProperties()(1).Key))
+        UI.Answer(UI.ChooseFile(xrf, 5), UI.Click("OK"))
+        Menu("mnuFromText")
+        Dim x1 As clsComponent = Stored(("x1" & u).ToUpper)
+        Assert.Equal({"lib\", "x1.prt", "Top", "1"}, {x1.ShortPath, x1.FileName, x1.CADConfig, x1.CADSystem.ToString})
+        Assert.Contains(("x1" & u).ToUpper, Rows())
+
+        UI.Answer(UI.ChooseFile(exported, 2), UI.Click("OK"))
+        Menu("mnuToText")
+        Dim line As String = File.ReadAllLines(exported).First(Function(l) l.StartsWith("P20" & u & vbTab))
+        Assert.StartsWith(full.Replace(",", vbTab), line)
+
+        UI.Answer(UI.ChooseFile(exported, 2), UI.Click("OK"))
+        Menu("mnuFromText")
+        Dim count As Integer = File.ReadAllLines(exported).Length
+        Assert.Equal(langStr(351, count, 0, count), UI.Messages.Last())
+    End Sub
+
+    <Fact>
+    Public Sub DatabaseImportMergesTheComponentsNotYetInTheLibrary()
+        Dim original As String = cwOPTDEF.clsLocalOptions.Instance.DatabasePath
+        Dim other As String = Path.Combine(TestEnv.Folder(), "other" & u)
+        Try
+            db.SetupCWLibrary(other, True)
+            Add("I1" & u)
+            Add("I2" & u)
+        Finally
+            db.SetupCWLibrary(original, True)
+        End Try
+        Add("I1" & u)
+        form = UI.OpenMain()
+        UI.Answer(UI.ChooseFile(Path.Combine(other, "ecadlib.db")), UI.Click("OK"))
+        Menu("mnuFromDB")
+        Assert.Equal(langStr(351, 2, 1, 1), UI.Messages.Last())
+        Assert.Contains("I2" & u, Rows())
+    End Sub
+
+    <Fact>
+    Public Sub DatabaseExportCopiesTheLibraryFile()
+        Dim copy As String = folder & "copy.db"
+        form = UI.OpenMain()
+        UI.Answer(UI.ChooseFile(copy), UI.Click("OK"))
+        Menu("mnuToDB")
+        Assert.Equal(File.ReadAllBytes(cwOPTDEF.clsLocalOptions.Instance.DatabasePath & "ecadlib.db"), File.ReadAllBytes(copy))
+    End Sub
+
+    <Fact>
+    Public Sub RemoveUnreferencedDeletesTheComponentsWhoseModelIsMissing()
+        File.WriteAllText(folder & "r.prt", "")
+        Add("R1" & u, file:="r.prt")
+        Add("R2" & u, file:="gone.prt")
+        form = UI.OpenMain()
+        UI.Answer(UI.Click("Yes"), UI.Click("OK"))
+        Menu("mnuRemove")
+        Assert.NotNull(Stored("R1" & u))
+        Assert.Null(Stored("R2" & u))
+        Assert.DoesNotContain("R2" & u, Rows())
+    End Sub
+
+    <Fact>
+    Public Sub HelpContentsShowsTheShippedPage()
+        Dim shown As String = folder & "shown.txt"
+        File.WriteAllText(folder & "viewer.sh", "#!/bin/sh" & vbLf & "echo ""$1"" > """ & shown & """" & vbLf)
+        Process.Start("chmod", "+x " & folder & "viewer.sh").WaitForExit()
+        Environment.SetEnvironmentVariable("MONO_HELP_VIEWER", folder & "viewer.sh")
+        form = UI.OpenMain()
+        Menu("mnuContents")
+        For wait As Integer = 1 To 100
+            If File.Exists(shown) Then Exit For
+            UI.Pump(50)
+        Next
+        Dim page As String = File.ReadAllText(shown).Trim()
+        Assert.EndsWith("cwLibrary.htm", page)
+        Assert.True(File.Exists(page))
+    End Sub
+
+    <Fact>
+    Public Sub SearchBoxNarrowsTheListAndItsClearingWaysBringItBack()
+        Add("Q1x" & u)
+        Add("Q2y" & u)
+        form = UI.OpenMain()
+        Dim box As cwLibrary.DelayTextBox = Ctl(Of cwLibrary.DelayTextBox)("componentsSearchBox")
+        box.Delay = 20
+        box.Text = "x" & u
+        UI.Pump(150)
+        Assert.Equal({"Q1x" & u}, Rows())
+
+        Menu("mnuSelectAllText")
+        Menu("mnuDeleteText")
+        UI.Pump(150)
+        Assert.Contains("Q2y" & u, Rows())
+
+        box.Text = "y" & u
+        UI.Pump(150)
+        Assert.Equal({"Q2y" & u}, Rows())
+        Ctl(Of Button)("btnClearComponentSearch").PerformClick()
+        UI.Pump(150)
+        Assert.Contains("Q1x" & u, Rows())
+
+        box.Text = "y" & u
+        box.Focus()
+        UI.Pump(150)
+        UI.CallMember(form, "frmMain_KeyDown", form, New KeyEventArgs(Keys.Escape))
+        UI.Pump(150)
+        Assert.Equal("", box.Text)
+        Assert.Contains("Q1x" & u, Rows())
+    End Sub
+
+    <Fact>
+    Public Sub ColumnFiltersNarrowTogetherClearOneByOneAndFollowColumnWidths()
+        Add("G1" & u, "CAPX" & u)
+        Add("G2" & u, "CAPX" & u)
+        Add("G3" & u, "RESX" & u)
+        form = UI.OpenMain()
+        Dim filters As Control.ControlCollection = Ctl(Of SplitContainer)("SplitContainerMain").Panel1.Controls
+        Dim category As String = langStr(2125)
+        Dim left As Integer = filters("btnFilter_" & category).Left
+        List.Columns(0).Width += 40
+        Assert.Equal(left + 40, filters("btnFilter_" & category).Left)
+
+        CType(filters("btnFilter_" & category), Button).PerformClick()
+        CType(filters("cbFilter_" & category), ComboBox).SelectedItem = "CAPX" & u
+        Assert.Equal({"G1" & u, "G2" & u}, Rows())
+        CType(filters("btnFilter_" & langStr(383)), Button).PerformClick()
+        CType(filters("cbFilter_" & langStr(383)), ComboBox).SelectedItem = "G2" & u
+        Assert.Equal({"G2" & u}, Rows())
+
+        CType(filters("btnClearFilter_" & langStr(383)), Button).PerformClick()
+        Assert.Equal({"G1" & u, "G2" & u}, Rows())
+        CType(filters("btnClearFilter_" & category), Button).PerformClick()
+        Assert.Contains("G3" & u, Rows())
+    End Sub
+
+    ''' <summary>Right-clicks the heading of the named column, as the context menu sees it.</summary>
+    Private Sub RightClickHeading(ByVal heading As String)
+        Dim column As ColumnHeader = List.Columns.Cast(Of ColumnHeader).First(Function(c) c.Text = heading)
+        Dim x As Integer = List.Columns.Cast(Of ColumnHeader).Take(column.Index).Sum(Function(c) c.Width) + 5
+        Cursor.Position = List.PointToScreen(New System.Drawing.Point(x, 5))
+        Dim args As New System.ComponentModel.CancelEventArgs
+        UI.CallMember(form, "mnuRHContext_Opening", List.ContextMenuStrip, args)
+        Assert.True(args.Cancel)
+        Assert.Equal(column.Index, CInt(UI.Member(form, "rightClickedColIndex")))
+    End Sub
+
+    Private Function ChooseColumn(ByVal name As String) As Action(Of Form)
+        Return Sub(dialog) UI.Later(dialog, Sub()
+                                                UI.Find(Of ComboBox)(dialog, Function(c) c.Name = "cbAddColumn").SelectedItem = name
+                                                UI.Find(Of Button)(dialog, Function(b) b.Name = "btnOK").PerformClick()
+                                            End Sub)
+    End Function
+
+    <Fact>
+    Public Sub PropertyColumnsAreAddedRememberedChangedAndRemoved()
+        Dim id As Integer = Add("C1" & u)
+        db.AddNewCustomProperty("Col" & u)
+        db.AddNewCustomProperty("Alt" & u)
+        Dim keys As List(Of KeyValuePair(Of Integer, String)) = db.GetAllCustomProperties()
+        db.AddNewCustomPropertyValue(id, keys.First(Function(k) k.Value = "Col" & u).Key, "v1")
+        db.AddNewCustomPropertyValue(id, keys.First(Function(k) k.Value = "Alt" & u).Key, "v2")
+        form = UI.OpenMain()
+        UI.Answer(ChooseColumn("Col" & u))
+        Ctl(Of Button)("btnAddNewPropertyColumn").PerformClick()
+        UI.Close(form)
+        form = UI.OpenMain()
+        Dim row As ListViewItem = List.Items.Cast(Of ListViewItem).First(Function(i) i.Text = "C1" & u)
+        Assert.Equal("v1", row.SubItems(List.Columns.Cast(Of ColumnHeader).First(Function(c) c.Text = "Col" & u).Index).Text)
+
+        RightClickHeading("Col" & u)
+        UI.Answer(ChooseColumn("Alt" & u))
+        Menu("mnuColHeaderChange")
+        row = List.Items.Cast(Of ListViewItem).First(Function(i) i.Text = "C1" & u)
+        Assert.Equal("v2", row.SubItems(List.Columns.Cast(Of ColumnHeader).First(Function(c) c.Text = "Alt" & u).Index).Text)
+        Assert.DoesNotContain("Col" & u, List.Columns.Cast(Of ColumnHeader).Select(Function(c) c.Text))
+
+        RightClickHeading("Alt" & u)
+        Menu("mnuColHeaderRemove")
+        Assert.DoesNotContain("Alt" & u, List.Columns.Cast(Of ColumnHeader).Select(Function(c) c.Text))
+    End Sub
+
+    <Fact>
+    Public Sub CustomPropertyIsAddedFilteredEditedInThePanelAndDeleted()
+        Dim k1 As Integer = Add("K1" & u)
+        Dim k2 As Integer = Add("K2" & u)
+        form = UI.OpenMain()
+        SelectRow("K1" & u)
+        UI.Answer(Sub(dialog) UI.Later(dialog, Sub()
+                                                   UI.Find(Of TextBox)(dialog, Function(t) t.Name = "txtPropName").Text = "Finish" & u
+                                                   UI.Find(Of TextBox)(dialog, Function(t) t.Name = "txtPropValue").Text = "Red"
+                                                   UI.Find(Of CheckBox)(dialog, Function(c) c.Name = "chkShowPropInTable").Checked = True
+                                                   UI.Find(Of Button)(dialog, Function(b) b.Name = "btnOK").PerformClick()
+                                               End Sub))
+        Panel(Of Button)("btnAddProperty").PerformClick()
+        Dim key As Integer = db.GetAllCustomProperties().First(Function(k) k.Value = "Finish" & u).Key
+        Assert.Equal("Red", db.GetCustomComponentPropertiesValue(k1, key))
+        Assert.Null(db.GetCustomComponentPropertiesValue(k2, key))
+
+        Dim filters As Control.ControlCollection = Ctl(Of SplitContainer)("SplitContainerMain").Panel1.Controls
+        CType(filters("btnFilter_Finish" & u), Button).PerformClick()
+        CType(filters("cbFilter_Finish" & u), ComboBox).SelectedItem = "Red"
+        Assert.Equal({"K1" & u}, Rows())
+        CType(filters("btnClearFilter_Finish" & u), Button).PerformClick()
+
+        SelectRow("K2" & u)
+        Dim box As TextBox = Panel(Of TextBox)("Finish" & u)
+        box.Focus()
+        box.Text = "Blue"
+        Panel(Of TextBox)("txtName").Focus()
+        UI.Pump(50)
+        Assert.Equal("Blue", db.GetCustomComponentPropertiesValue(k2, key))
+        SelectRow("K1" & u)
+        Assert.Equal("Red", box.Text)
+
+        UI.Answer(ChooseColumn("Finish" & u), UI.Click("Yes"))
+        Panel(Of Button)("btnDeleteProperty").PerformClick()
+        Assert.DoesNotContain("Finish" & u, db.GetAllCustomProperties().Select(Function(k) k.Value))
+        Assert.Null(db.GetCustomComponentPropertiesValue(k2, key))
+        Assert.DoesNotContain("Finish" & u, List.Columns.Cast(Of ColumnHeader).Select(Function(c) c.Text))
+    End Sub
+
+    <Fact>
+    Public Sub SelectAllSelectsEveryRow()
+        Add("A1" & u)
+        Add("A2" & u)
+        form = UI.OpenMain()
+        Menu("mnuSelectAll")
+        Assert.Equal(List.Items.Count, List.SelectedItems.Count)
+    End Sub
+
+    <Fact>
+    Public Sub ExitClosesTheWindowAndTellsTheCaller()
+        Dim changes As Integer = 0
+        form = UI.OpenMain()
+        AddHandler form.LibraryInfoChanged, Sub() changes += 1
+        Menu("mnuExit")
+        Assert.True(form.IsDisposed)
+        Assert.Equal(1, changes)
     End Sub
 
 End Class

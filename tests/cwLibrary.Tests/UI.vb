@@ -19,6 +19,22 @@ Public Module UI
         Return form
     End Function
 
+    ''' <summary>
+    ''' Disposes the window, the dialogs it keeps and the message boxes they own: under Mono a form
+    ''' left to its finalizer calls on its owner when the test domain is unloaded, and fails.
+    ''' </summary>
+    Public Sub Close(ByVal form As Form)
+        Dim forms As List(Of Form) = form.GetType().GetFields(BindingFlags.NonPublic Or BindingFlags.Instance) _
+            .Where(Function(f) GetType(Form).IsAssignableFrom(f.FieldType)).Select(Function(f) CType(f.GetValue(form), Form)) _
+            .Where(Function(f) f IsNot Nothing).Concat({form}).ToList()
+        For Each dialog As Form In forms
+            For Each owned As Form In dialog.OwnedForms
+                owned.Dispose()
+            Next
+            dialog.Dispose()
+        Next
+    End Sub
+
     Public Sub Pump(ByVal milliseconds As Integer)
         Dim until As Date = Date.Now.AddMilliseconds(milliseconds)
         Do
@@ -33,7 +49,7 @@ Public Module UI
     Public Sub Answer(ByVal ParamArray actions() As Action(Of Form))
         Dim queue As New Queue(Of Action(Of Form))(actions)
         Dim last As Form = Nothing
-        If m_Timer IsNot Nothing Then m_Timer.Dispose()
+        StopAnswering()
         Messages.Clear()
         m_Timer = New Timer With {.Interval = 50}
         AddHandler m_Timer.Tick,
@@ -49,6 +65,11 @@ Public Module UI
                 If queue.Count > 0 Then queue.Dequeue()(dialog) Else dialog.DialogResult = DialogResult.Cancel
             End Sub
         m_Timer.Start()
+    End Sub
+
+    Public Sub StopAnswering()
+        If m_Timer IsNot Nothing Then m_Timer.Dispose()
+        m_Timer = Nothing
     End Sub
 
     ''' <summary>Clicks the dialog's button with that caption (ignoring the access-key mark).</summary>
