@@ -212,6 +212,7 @@ Public Class MainFormTests
         UI.Answer(UI.ChooseFile(csv), UI.Click("Yes"), UI.Click("OK"))
         Menu("mnuFromText")
         Assert.Equal(langStr(351, 8, 7, 0), UI.Messages.Last())
+        Assert.Equal(folder, cwLibrary.clsCREATEINI.Settings.IniReadValue("Options", "LastCustomFolder"))
         Assert.Equal("acme", db.GetComponentPropertiesValue(CInt(Stored("P20" & u).ID), db.GetAllProperties()(1).Key))
         UI.Answer(UI.ChooseFile(xrf, 5), UI.Click("OK"))
         Menu("mnuFromText")
