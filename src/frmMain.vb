@@ -149,7 +149,8 @@ Partial Public Class frmMain
     End Sub
 
     ''' <summary>
-    ''' Shows the first selected row's component in the panel and its position in the status bar.
+    ''' Shows the first selected row's component in the panel, with its buttons, and its position in
+    ''' the status bar.
     ''' </summary>
     Private Sub ShowDetails()
         If ComponentList.SelectedItems.Count = 0 Then Exit Sub
@@ -159,6 +160,9 @@ Partial Public Class frmMain
         If component Is Nothing Then Exit Sub
         Text = AppName & " " & cwLanguage.clsLanguage.langStr(333) & " - " & component.Name
         ctlComponent.ShowComponent(component)
+        ctlComponent.EnableEditPropertyButton(Not (AddMode Or EditMode))
+        ctlComponent.EnableAddNewCustomPropertyButton(True)
+        ctlComponent.EnableDeleteCustomPropertyButton(True)
     End Sub
 
     ''' <summary>

@@ -352,7 +352,10 @@ Namespace Global.cwDatabase
             Return result
         End Function
 
-        ''' <summary>Reads components by column name, so a library without some columns reads too.</summary>
+        ''' <summary>
+        ''' Reads components by column name, so a library without some columns reads too. Numbers
+        ''' are read as Double: the provider hands REAL columns on as Single.
+        ''' </summary>
         Private Shared Function ReadComponents(ByVal conn As SqliteConnection, ByVal sql As String, ByVal ParamArray values() As Object) As clsComponent()
             Dim result As New List(Of clsComponent)
             Using cmd As SqliteCommand = Command(conn, sql, values), reader As SqliteDataReader = cmd.ExecuteReader()
@@ -368,16 +371,16 @@ Namespace Global.cwDatabase
                             Case "ShortPath" : c.ShortPath = CStr(v)
                             Case "FileName" : c.FileName = CStr(v)
                             Case "CADConfig" : c.CADConfig = CStr(v)
-                            Case "Height" : c.Height = CDbl(v) * 1000
+                            Case "Height" : c.Height = reader.GetDouble(i) * 1000
                             Case "Orientation" : c.Orientation = CInt(v)
                             Case "RefDesSeed" : c.RefDesPrefix = CStr(v)
                             Case "Type" : c.Type = CType(CInt(v), cwComponentType)
                             Case "CADSystem" : c.CADSystem = CInt(v)
-                            Case "Xpos" : c.Shape.Xpos = CDbl(v)
-                            Case "Ypos" : c.Shape.Ypos = CDbl(v)
-                            Case "Zpos" : c.Shape.Zpos = CDbl(v)
-                            Case "Rotation" : c.Shape.Rotation = CDbl(v)
-                            Case "Version" : c.Version = CDbl(v)
+                            Case "Xpos" : c.Shape.Xpos = reader.GetDouble(i)
+                            Case "Ypos" : c.Shape.Ypos = reader.GetDouble(i)
+                            Case "Zpos" : c.Shape.Zpos = reader.GetDouble(i)
+                            Case "Rotation" : c.Shape.Rotation = reader.GetDouble(i)
+                            Case "Version" : c.Version = reader.GetDouble(i)
                             Case "DeviceClass" : c.DeviceClass = CStr(v)
                             Case "swDocID" : c.swDocID = CStr(v)
                         End Select

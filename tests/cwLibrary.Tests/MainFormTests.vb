@@ -169,16 +169,24 @@ Public Class MainFormTests
     End Sub
 
     <Fact>
-    Public Sub AddMultipleComponentsAddsThePartFilesOfAFolder()
+    Public Sub AddMultipleComponentsFillsANewLibraryFromAFolderOfPartFiles()
+        Dim original As String = cwOPTDEF.clsLocalOptions.Instance.DatabasePath
         File.WriteAllText(folder & "m" & u & ".prt", "")
-        form = UI.OpenMain()
-        UI.Answer(Sub(dialog) UI.Later(dialog, Sub()
-                                                   UI.Find(Of TextBox)(dialog, Function(t) t.Name = "txtFolder").Text = folder
-                                                   UI.Find(Of Button)(dialog, Function(b) b.Name = "btnImport").PerformClick()
-                                               End Sub), UI.Click("OK"))
-        Menu("mnuAddExisting")
-        Assert.Contains("m" & u, Rows())
-        Assert.Equal(langStr(351, 1, 1, 0), UI.Messages.Last())
+        Try
+            db.SetupCWLibrary(Path.Combine(TestEnv.Folder(), "new" & u), True)
+            form = UI.OpenMain()
+            Assert.Equal("0/0", Ctl(Of Object)("lblCount").Text)
+            UI.Answer(Sub(dialog) UI.Later(dialog, Sub()
+                                                       UI.Find(Of TextBox)(dialog, Function(t) t.Name = "txtFolder").Text = folder
+                                                       UI.Find(Of Button)(dialog, Function(b) b.Name = "btnImport").PerformClick()
+                                                   End Sub), UI.Click("OK"))
+            Menu("mnuAddExisting")
+            Assert.Equal({"m" & u}, Rows())
+            Assert.Equal(langStr(351, 1, 1, 0), UI.Messages.Last())
+            Assert.True(Panel(Of Button)("btnEdit").Enabled)
+        Finally
+            db.SetupCWLibrary(original, True)
+        End Try
     End Sub
 
     <Fact>
@@ -201,7 +209,7 @@ Public Class MainFormTests
         Dim csv As String = folder & "import.csv"
         Dim xrf As String = folder & "import.xrf"
         Dim exported As String = folder & "export.txt"
-        Dim full As String = "P20" & u & ",PN20,lib/,p20.prt,cfg,2.5,7,R,3,0,1.5,2.5,90,0.5,RES,desc,acme,sup,10k,0603"
+        Dim full As String = "P20" & u & ",PN20,lib/,p20.prt,cfg,0.8,7,R,3,0,0.3,2.5,90,0.5,RES,desc,acme,sup,10k,0603"
         File.WriteAllLines(csv, {"P5" & u & ",lib/,p5.prt,cfg,2.5", "P6" & u & ",lib/,p6.prt,cfg,2.5,2",
                                  "P10" & u & ",PN10,lib/,p10.prt,cfg,2.5,7,R,3,0", "P13" & u & ",PN13,lib/,p13.prt,cfg,2.5,7,R,3,0,1.5,2.5,90",
                                  "P14" & u & ",PN14,lib/,p14.prt,cfg,2.5,7,R,3,0,1.5,2.5,90,0.5", "P15" & u & ",PN15,lib/,p15.prt,cfg,2.5,7,R,3,0,1.5,2.5,90,0.5,RES",
