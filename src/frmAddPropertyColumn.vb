@@ -10,8 +10,8 @@ Public Class frmAddPropertyColumn
         InitializeComponent()
         Text = langStr(3212)
         lblAvailableProperties.Text = langStr(3213)
-        btnOK.Text = langStr(3210)
-        btnCancel.Text = langStr(3211)
+        btnOK.Text = langStr(3105)
+        btnCancel.Text = langStr(3106)
     End Sub
 
 End Class

@@ -13,8 +13,8 @@ Public Class frmNewCustomProperty
         lblPropValue.Text = langStr(3207)
         chkApplyToAllComp.Text = langStr(3208)
         chkShowPropInTable.Text = langStr(3209)
-        btnOK.Text = langStr(3210)
-        btnCancel.Text = langStr(3211)
+        btnOK.Text = langStr(3105)
+        btnCancel.Text = langStr(3106)
     End Sub
 
 End Class
