@@ -65,19 +65,35 @@ Public Class MainFormTests
     End Sub
 
     <Fact>
-    Public Sub StartListsTheLibrarySortedWithTranslatedHeadingsAndShowsTheFirstRow()
+    Public Sub StartShowsTheLibrarySortedWithTranslatedHeadingsAndTheFirstRow()
+        Dim failure As Exception = Nothing
+        Dim timer As New Timer With {.Interval = 50}
         Add("B" & u, "CAP")
         Add("A" & u)
-        form = UI.OpenMain()
-
-        Assert.Equal({langStr(383), langStr(382), langStr(2125), langStr(337), langStr(337) & " (" & langStr(1014) & ")"}, List.Columns.Cast(Of ColumnHeader).Take(5).Select(Function(c) c.Text).ToArray())
-        Assert.Equal(langStr(793), Ctl(Of ToolStripItem)("mnuFile").Text)
-        Assert.Contains("A" & u, Rows())
-        Assert.Equal(Rows().OrderBy(Function(r) r, StringComparer.CurrentCulture).ToList(), Rows())
-        Assert.True(List.Items(0).Selected)
-        Assert.Equal("1/" & List.Items.Count, Ctl(Of Object)("lblCount").Text)
-        Assert.Equal(List.Items(0).Text, Panel(Of TextBox)("txtName").Text)
-        Assert.False(Panel(Of Button)("btnOK").Enabled)
+        AddHandler timer.Tick,
+            Sub()
+                form = Application.OpenForms.OfType(Of cwLibrary.frmMain)().FirstOrDefault()
+                If form Is Nothing OrElse List.Items.Count = 0 Then Return
+                timer.Stop()
+                Try
+                    Assert.Equal({langStr(383), langStr(382), langStr(2125), langStr(337), langStr(337) & " (" & langStr(1014) & ")"}, List.Columns.Cast(Of ColumnHeader).Take(5).Select(Function(c) c.Text).ToArray())
+                    Assert.Equal(langStr(793), Ctl(Of ToolStripItem)("mnuFile").Text)
+                    Assert.Contains("A" & u, Rows())
+                    Assert.Equal(Rows().OrderBy(Function(r) r, StringComparer.CurrentCulture).ToList(), Rows())
+                    Assert.True(List.Items(0).Selected)
+                    Assert.Equal("1/" & List.Items.Count, Ctl(Of Object)("lblCount").Text)
+                    Assert.Equal(List.Items(0).Text, Panel(Of TextBox)("txtName").Text)
+                    Assert.False(Panel(Of Button)("btnOK").Enabled)
+                Catch ex As Exception
+                    failure = ex
+                End Try
+                form.Close()
+            End Sub
+        timer.Start()
+        GetType(cwLibrary.frmMain).Assembly.EntryPoint.Invoke(Nothing, Nothing)
+        timer.Dispose()
+        Assert.NotNull(form)
+        If failure IsNot Nothing Then Throw failure
     End Sub
 
     <Fact>
