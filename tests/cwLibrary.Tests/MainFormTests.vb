@@ -416,22 +416,32 @@ Public Class MainFormTests
         Assert.DoesNotContain("Alt" & u, List.Columns.Cast(Of ColumnHeader).Select(Function(c) c.Text))
     End Sub
 
+    Private Function NewProperty(ByVal name As String, ByVal value As String, ByVal toAll As Boolean) As Action(Of Form)
+        Return Sub(dialog) UI.Later(dialog, Sub()
+                                                UI.Find(Of TextBox)(dialog, Function(t) t.Name = "txtPropName").Text = name
+                                                UI.Find(Of TextBox)(dialog, Function(t) t.Name = "txtPropValue").Text = value
+                                                UI.Find(Of CheckBox)(dialog, Function(c) c.Name = "chkApplyToAllComp").Checked = toAll
+                                                UI.Find(Of CheckBox)(dialog, Function(c) c.Name = "chkShowPropInTable").Checked = Not toAll
+                                                UI.Find(Of Button)(dialog, Function(b) b.Name = "btnOK").PerformClick()
+                                            End Sub)
+    End Function
+
     <Fact>
-    Public Sub CustomPropertyIsAddedFilteredEditedInThePanelAndDeleted()
+    Public Sub CustomPropertiesAreAddedFilteredEditedInThePanelAndDeleted()
         Dim k1 As Integer = Add("K1" & u)
         Dim k2 As Integer = Add("K2" & u)
         form = UI.OpenMain()
         SelectRow("K1" & u)
-        UI.Answer(Sub(dialog) UI.Later(dialog, Sub()
-                                                   UI.Find(Of TextBox)(dialog, Function(t) t.Name = "txtPropName").Text = "Finish" & u
-                                                   UI.Find(Of TextBox)(dialog, Function(t) t.Name = "txtPropValue").Text = "Red"
-                                                   UI.Find(Of CheckBox)(dialog, Function(c) c.Name = "chkShowPropInTable").Checked = True
-                                                   UI.Find(Of Button)(dialog, Function(b) b.Name = "btnOK").PerformClick()
-                                               End Sub))
+        UI.Answer(NewProperty("Finish" & u, "Red", False))
         Panel(Of Button)("btnAddProperty").PerformClick()
         Dim key As Integer = db.GetAllCustomProperties().First(Function(k) k.Value = "Finish" & u).Key
         Assert.Equal("Red", db.GetCustomComponentPropertiesValue(k1, key))
         Assert.Null(db.GetCustomComponentPropertiesValue(k2, key))
+        UI.Answer(NewProperty("Coat" & u, "None", True))
+        Panel(Of Button)("btnAddProperty").PerformClick()
+        Dim coat As Integer = db.GetAllCustomProperties().First(Function(k) k.Value = "Coat" & u).Key
+        Assert.Equal({"None", "None"}, {db.GetCustomComponentPropertiesValue(k1, coat), db.GetCustomComponentPropertiesValue(k2, coat)})
+        Assert.DoesNotContain("Coat" & u, List.Columns.Cast(Of ColumnHeader).Select(Function(c) c.Text))
 
         Dim filters As Control.ControlCollection = Ctl(Of SplitContainer)("SplitContainerMain").Panel1.Controls
         CType(filters("btnFilter_Finish" & u), Button).PerformClick()
