@@ -33,8 +33,7 @@ Namespace Global.cwDatabase
         ''' </summary>
         Public Sub SetupCWLibrary(ByVal databaseFolder As String, ByVal createTables As Boolean)
             If databaseFolder <> "" Then
-                If Not databaseFolder.EndsWith(Path.DirectorySeparatorChar) Then databaseFolder &= Path.DirectorySeparatorChar
-                clsLocalOptions.Instance.DatabasePath = databaseFolder
+                clsLocalOptions.Instance.DatabasePath = clsLocalOptions.WithSeparator(databaseFolder)
             End If
             m_SchemaFile = Nothing
             If createTables Then

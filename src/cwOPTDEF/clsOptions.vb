@@ -77,7 +77,7 @@ Namespace Global.cwOPTDEF
             Return Path.GetDirectoryName(clsCREATEINI.Settings.FileName)
         End Function
 
-        Private Shared Function WithSeparator(folder As String) As String
+        Friend Shared Function WithSeparator(folder As String) As String
             If folder.EndsWith(Path.DirectorySeparatorChar) Then Return folder
             Return folder & Path.DirectorySeparatorChar
         End Function
