@@ -101,6 +101,13 @@ Partial Public Class frmMain
             If disposing AndAlso components IsNot Nothing Then
                 components.Dispose()
             End If
+            If disposing Then
+                ' The dialogs the window keeps go with it: left to their finalizers, Mono would lay
+                ' them out again at process end, after their fonts are gone.
+                For Each dialog As Form In New Form() {objFind, objImportPartForm, objNewCustomProp, objAddPropertyColumn}
+                    If dialog IsNot Nothing Then dialog.Dispose()
+                Next
+            End If
         Finally
             MyBase.Dispose(disposing)
         End Try

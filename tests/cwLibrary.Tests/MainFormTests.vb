@@ -19,7 +19,7 @@ Public Class MainFormTests
 
     Public Sub Dispose() Implements IDisposable.Dispose
         UI.StopAnswering()
-        If form IsNot Nothing Then UI.Close(form)
+        If form IsNot Nothing Then form.Dispose()
     End Sub
 
     ''' <summary>Adds a component whose model file is file (in the test's folder) and returns its ID.</summary>
@@ -399,7 +399,7 @@ Public Class MainFormTests
         form = UI.OpenMain()
         UI.Answer(ChooseColumn("Col" & u))
         Ctl(Of Button)("btnAddNewPropertyColumn").PerformClick()
-        UI.Close(form)
+        form.Dispose()
         form = UI.OpenMain()
         Dim row As ListViewItem = List.Items.Cast(Of ListViewItem).First(Function(i) i.Text = "C1" & u)
         Assert.Equal("v1", row.SubItems(List.Columns.Cast(Of ColumnHeader).First(Function(c) c.Text = "Col" & u).Index).Text)
@@ -476,12 +476,21 @@ Public Class MainFormTests
     End Sub
 
     <Fact>
-    Public Sub ExitClosesTheWindowAndTellsTheCaller()
+    Public Sub ExitClosesTheWindowWithTheDialogsItKeepsAndTellsTheCaller()
         Dim changes As Integer = 0
         form = UI.OpenMain()
         AddHandler form.LibraryInfoChanged, Sub() changes += 1
+        ' Find with no match leaves a message box owned by the kept Find dialog.
+        UI.Answer(Sub(dialog) UI.Later(dialog, Sub()
+                                                   UI.Find(Of TextBox)(dialog, Function(t) t.Name = "txtFindWhat").Text = "zzz" & u
+                                                   UI.Find(Of Button)(dialog, Function(b) b.Name = "btnFindNext").PerformClick()
+                                                   UI.Find(Of Button)(dialog, Function(b) b.Name = "btnClose").PerformClick()
+                                               End Sub), UI.Click("OK"))
+        Menu("mnuFind")
+        Assert.Equal(langStr(3204, "zzz" & u), UI.Messages.Last())
         Menu("mnuExit")
         Assert.True(form.IsDisposed)
+        Assert.True(Ctl(Of Form)("objFind").IsDisposed)
         Assert.Equal(1, changes)
     End Sub
 

@@ -19,22 +19,6 @@ Public Module UI
         Return form
     End Function
 
-    ''' <summary>
-    ''' Disposes the window, the dialogs it keeps and the message boxes they own: under Mono a form
-    ''' left to its finalizer calls on its owner when the test domain is unloaded, and fails.
-    ''' </summary>
-    Public Sub Close(ByVal form As Form)
-        Dim forms As List(Of Form) = form.GetType().GetFields(BindingFlags.NonPublic Or BindingFlags.Instance) _
-            .Where(Function(f) GetType(Form).IsAssignableFrom(f.FieldType)).Select(Function(f) CType(f.GetValue(form), Form)) _
-            .Where(Function(f) f IsNot Nothing).Concat({form}).ToList()
-        For Each dialog As Form In forms
-            For Each owned As Form In dialog.OwnedForms
-                owned.Dispose()
-            Next
-            dialog.Dispose()
-        Next
-    End Sub
-
     Public Sub Pump(ByVal milliseconds As Integer)
         Dim until As Date = Date.Now.AddMilliseconds(milliseconds)
         Do
