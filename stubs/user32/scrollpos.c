@@ -1,34 +1,32 @@
 /* Stand-in for the two scroll-position functions of Windows' user32.dll (GetScrollPos, SetScrollPos)
-   that xListView calls. Mono maps user32.dll to this library (dllmap in app.config). There are no
-   native scroll bars here, so the position is only kept per window and bar in a small table. */
+   that xListView calls. Mono maps user32.dll to this library (dllmap in app.config). Mono's ListView
+   draws its own scroll bars and keeps its offsets, in pixels, in its fields h_marker and v_marker:
+   GetScrollPos reads them through Mono's embedding API, which the mono process exports. */
 
-#define SLOTS 64
+#include <mono/jit/jit.h>
+#include <mono/metadata/object.h>
+#include <mono/metadata/class.h>
+#include <mono/metadata/image.h>
 
-static struct { void *hwnd; int bar; int pos; } slots[SLOTS];
+#define SB_VERT 1
 
-/* Returns the slot of the window and bar, taking a free one (or the last) if there is none yet. */
-static int find(void *hwnd, int nBar)
-{
-    int i;
-    for (i = 0; i < SLOTS; i++)
-        if (slots[i].hwnd == hwnd && slots[i].bar == nBar) return i;
-    for (i = 0; i < SLOTS - 1 && slots[i].hwnd; i++) ;
-    slots[i].hwnd = hwnd;
-    slots[i].bar = nBar;
-    slots[i].pos = 0;
-    return i;
-}
-
+/* The scroll offset in pixels of the list behind hwnd: nBar SB_HORZ (0) or SB_VERT (1). */
 int GetScrollPos(void *hwnd, int nBar)
 {
-    return slots[find(hwnd, nBar)].pos;
+    MonoImage *forms = mono_image_loaded("System.Windows.Forms");
+    MonoClass *control = mono_class_from_name(forms, "System.Windows.Forms", "Control");
+    MonoClass *listView = mono_class_from_name(forms, "System.Windows.Forms", "ListView");
+    void *args[1] = { &hwnd };
+    MonoObject *list = mono_runtime_invoke(mono_class_get_method_from_name(control, "FromHandle", 1), NULL, args, NULL);
+    int pos = 0;
+    mono_field_get_value(list, mono_class_get_field_from_name(listView, nBar == SB_VERT ? "v_marker" : "h_marker"), &pos);
+    return pos;
 }
 
-/* Sets the position and returns the previous one. */
+/* Nothing calls it; the list's own scroll bars move it. Returns the current position. */
 int SetScrollPos(void *hwnd, int nBar, int nPos, int bRedraw)
 {
-    int i = find(hwnd, nBar), old = slots[i].pos;
+    (void)nPos;
     (void)bRedraw;
-    slots[i].pos = nPos;
-    return old;
+    return GetScrollPos(hwnd, nBar);
 }

@@ -346,7 +346,7 @@ Public Class MainFormTests
     End Sub
 
     <Fact>
-    Public Sub ColumnFiltersNarrowTogetherClearOneByOneAndFollowColumnWidths()
+    Public Sub ColumnFiltersNarrowTogetherClearOneByOneAndFollowColumnWidthsAndScrolling()
         Add("G1" & u, "CAPX" & u)
         Add("G2" & u, "CAPX" & u)
         Add("G3" & u, "RESX" & u)
@@ -368,6 +368,21 @@ Public Class MainFormTests
         Assert.Equal({"G1" & u, "G2" & u}, Rows())
         CType(filters("btnClearFilter_" & category), Button).PerformClick()
         Assert.Contains("G3" & u, Rows())
+
+        ' Three clicks on the right arrow of the list's horizontal scroll bar.
+        List.Columns(0).Width = List.Width * 2
+        UI.Pump(50)
+        Dim flags As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
+        Dim bar As ScrollBar = CType(GetType(ListView).GetField("h_scroll", flags).GetValue(List), ScrollBar)
+        Dim arrow As Drawing.Rectangle = CType(GetType(ScrollBar).GetProperty("SecondArrowArea", flags).GetValue(bar), Drawing.Rectangle)
+        Dim click As New MouseEventArgs(MouseButtons.Left, 1, arrow.X + arrow.Width \ 2, arrow.Y + arrow.Height \ 2, 0)
+        For n As Integer = 1 To 3
+            GetType(ScrollBar).GetMethod("OnMouseDownSB", flags).Invoke(bar, {bar, click})
+            GetType(ScrollBar).GetMethod("OnMouseUpSB", flags).Invoke(bar, {bar, click})
+            UI.Pump(20)
+        Next
+        Assert.True(bar.Value > 0)
+        Assert.Equal(List.Columns(0).Width - 11 - bar.Value, filters("btnFilter_" & langStr(383)).Left)
     End Sub
 
     ''' <summary>Right-clicks the heading of the named column, as the context menu sees it.</summary>
