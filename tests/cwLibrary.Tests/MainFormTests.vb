@@ -205,16 +205,21 @@ Public Class MainFormTests
         End Try
     End Sub
 
+    ''' <summary>Types the text into the Find dialog, presses Find Next, then Close.</summary>
+    Private Function FindNextThenClose(ByVal text As String) As Action(Of Form)
+        Return Sub(dialog) UI.Later(dialog, Sub()
+                                                UI.Find(Of TextBox)(dialog, Function(t) t.Name = "txtFindWhat").Text = text
+                                                UI.Find(Of Button)(dialog, Function(b) b.Name = "btnFindNext").PerformClick()
+                                                UI.Find(Of Button)(dialog, Function(b) b.Name = "btnClose").PerformClick()
+                                            End Sub)
+    End Function
+
     <Fact>
     Public Sub FindSelectsTheNextMatchingRow()
         Add("F1" & u)
         Add("F2" & u)
         form = UI.OpenMain()
-        UI.Answer(Sub(dialog) UI.Later(dialog, Sub()
-                                                   UI.Find(Of TextBox)(dialog, Function(t) t.Name = "txtFindWhat").Text = "f2" & u
-                                                   UI.Find(Of Button)(dialog, Function(b) b.Name = "btnFindNext").PerformClick()
-                                                   UI.Find(Of Button)(dialog, Function(b) b.Name = "btnClose").PerformClick()
-                                               End Sub))
+        UI.Answer(FindNextThenClose("f2" & u))
         Menu("mnuFind")
         Assert.Equal("F2" & u, List.SelectedItems.Cast(Of ListViewItem).Single().Text)
         Assert.Equal("F2" & u, Panel(Of TextBox)("txtName").Text)
@@ -496,11 +501,7 @@ Public Class MainFormTests
         form = UI.OpenMain()
         AddHandler form.LibraryInfoChanged, Sub() changes += 1
         ' Find with no match leaves a message box owned by the kept Find dialog.
-        UI.Answer(Sub(dialog) UI.Later(dialog, Sub()
-                                                   UI.Find(Of TextBox)(dialog, Function(t) t.Name = "txtFindWhat").Text = "zzz" & u
-                                                   UI.Find(Of Button)(dialog, Function(b) b.Name = "btnFindNext").PerformClick()
-                                                   UI.Find(Of Button)(dialog, Function(b) b.Name = "btnClose").PerformClick()
-                                               End Sub), UI.Click("OK"))
+        UI.Answer(FindNextThenClose("zzz" & u), UI.Click("OK"))
         Menu("mnuFind")
         Assert.Equal(langStr(3204, "zzz" & u), UI.Messages.Last())
         Menu("mnuExit")
