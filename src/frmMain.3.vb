@@ -354,6 +354,7 @@ Partial Public Class frmMain
                             For Each cboxControl As Windows.Forms.ComboBox In cbBoxControls
                                 If cboxControl.Tag.Equals("cbFilter_" & objColumn.Text) Then
                                     cbBoxControls.Remove(cboxControl)
+                                    cboxControl.Dispose()
                                     Exit For
                                 End If
                             Next
@@ -361,6 +362,7 @@ Partial Public Class frmMain
                             For Each filterControl As Windows.Forms.Button In filterBtnControls
                                 If filterControl.Tag.Equals("btnFilter_" & objColumn.Text) Then
                                     filterBtnControls.Remove(filterControl)
+                                    filterControl.Dispose()
                                     Exit For
                                 End If
                             Next
@@ -368,6 +370,7 @@ Partial Public Class frmMain
                             For Each clearFilterControl As Windows.Forms.Button In clearFilterBtnControls
                                 If clearFilterControl.Tag.Equals("btnClearFilter_" & objColumn.Text) Then
                                     clearFilterBtnControls.Remove(clearFilterControl)
+                                    clearFilterControl.Dispose()
                                     Exit For
                                 End If
                             Next
@@ -405,6 +408,7 @@ Partial Public Class frmMain
                 objAddPropertyColumn.Dispose()
                 objAddPropertyColumn.Close()
             End If
+            toolTipShowSwDoc18.Dispose()
         Catch ex As Exception
             MessageBox.Show(ex.ToString)
         Finally

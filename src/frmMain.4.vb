@@ -109,7 +109,7 @@ Partial Public Class frmMain
                                     ' fails to end with it.
                                     If InStr(CABName, clsOptions.Instance.CADPartExt, CompareMethod.Text) = 0 Then CABName = CABName & clsOptions.Instance.CADPartExt
                                     If CABPath = "" Then CABPath = ""
-                                    If IsNumeric(Mid(strTempField(0), 1, 1)) Then DeviceClass = "N" Else DeviceClass = Mid(strField(0), 1, 1)
+                                    If IsNumeric(Mid(strField(0), 1, 1)) Then DeviceClass = "N" Else DeviceClass = Mid(strField(0), 1, 1)
                                     Material = "1"
                                     ' A part that FindComponent already finds is only counted as
                                     ' existing, and this row changes nothing.
@@ -422,7 +422,7 @@ Partial Public Class frmMain
                     ' ImportDBItems fills the three counters, and they are shown only when it
                     ' returns True.
                     If objDatabase.ImportDBItems(strFileName, itmExistingParts, itmImportLines, itmImportedParts) Then
-                        StrMsg = langStr(351, itmExistingParts.ToString, itmImportedParts.ToString, itmImportLines.ToString)
+                        StrMsg = langStr(351, itmImportLines.ToString, itmImportedParts.ToString, itmExistingParts.ToString)
                         MessageBoxEx.Show(StrMsg, AppName, MessageBoxButtons.OK, MessageBoxIcon.Information)
                         Return True
                     Else
@@ -449,7 +449,7 @@ Partial Public Class frmMain
         Dim dbComponents() As clsComponent
         Dim OutputString As String
         Dim objExportFile As SaveFileDialog
-        Dim objFileStream As System.IO.StreamWriter
+        Dim objFileStream As System.IO.StreamWriter = Nothing
         Dim strFilename As String
         Dim FieldSeparator As String
         Dim exportAll As Boolean
@@ -469,7 +469,7 @@ Partial Public Class frmMain
             objExportFile.Title = langStr(346)
             objExportFile.Filter = langStr(1088) & " (*.csv)|*.csv|" & langStr(1089) & " (*.csv)|*.csv|" & langStr(1090) & " (*.txt) |*.txt"
 
-            clsOptions.Instance.LastCustomFolder = objExportFile.InitialDirectory
+            objExportFile.InitialDirectory = clsOptions.Instance.LastCustomFolder
             'Display Save File selection
             If objExportFile.ShowDialog = Windows.Forms.DialogResult.Cancel Then Exit Sub
 
@@ -537,6 +537,8 @@ Partial Public Class frmMain
         Catch ex As Exception
             MessageBoxEx.Show(langStr(1235) & ": " & ex.ToString, AppName, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
         Finally
+            ' Closes the file also when the export stops part way.
+            If objFileStream IsNot Nothing Then objFileStream.Close()
             Cursor = Cursors.Default
         End Try
 
@@ -557,7 +559,7 @@ Partial Public Class frmMain
             objExportFile.Title = langStr(346)
             objExportFile.Filter = AppName & " " & langStr(333) & " (*.db)|*.db"
             objExportFile.FileName = "ecadlib.db"
-            clsOptions.Instance.LastCustomFolder = objExportFile.InitialDirectory
+            objExportFile.InitialDirectory = clsOptions.Instance.LastCustomFolder
             'Display Save File selection
             If objExportFile.ShowDialog = Windows.Forms.DialogResult.Cancel Then Exit Sub
 

@@ -14,10 +14,12 @@ Partial Public Class frmMain
     Private Sub componentLibrary_TextChanged(ByVal sender As Object, ByVal e As EventArgs) Handles componentsSearchBox.TextChanged
         Dim objFilteredComponent As ListViewItem
         Dim searchText As String = componentsSearchBox.Text
+        Dim searchBoxHadFocus As Boolean = componentsSearchBox.Focused
 
         Try
             ' The box is disabled while the list is rebuilt so that typing cannot start a second
-            ' rebuild. The Finally block enables it again even when an error occurs.
+            ' rebuild. The Finally block enables it again even when an error occurs, and gives it
+            ' back the focus that disabling took away.
             componentsSearchBox.Enabled = False
             ' Edits to the single selected item are saved before the rebuild, because the rebuild
             ' clears the items and the selection with them.
@@ -81,6 +83,7 @@ Partial Public Class frmMain
             MessageBox.Show(ex.Message.ToString)
         Finally
             componentsSearchBox.Enabled = True
+            If searchBoxHadFocus Then componentsSearchBox.Focus()
         End Try
 
     End Sub
@@ -99,6 +102,8 @@ Partial Public Class frmMain
             MessageBox.Show(ex.Message.ToString)
         Finally
             componentsSearchBox.Enabled = True
+            ' The Focus call above finds the box disabled, so the focus is given here.
+            componentsSearchBox.Focus()
         End Try
 
     End Sub

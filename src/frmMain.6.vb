@@ -503,6 +503,7 @@ Partial Public Class frmMain
                 maxWidth = newWidth
             End If
         Next
+        g.Dispose()
         cbo.DropDownWidth = maxWidth
     End Sub
 

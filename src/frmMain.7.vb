@@ -95,9 +95,9 @@ Partial Public Class frmMain
                         ' unfiltered rows, not ComponentList. A second filter therefore does not
                         ' compound on rows already hidden.
                         For Each item As ListViewItem In copyOfComponentList.Items
-                            ' Equals is exact and case-sensitive, and the cell text is not trimmed
-                            ' here.
-                            If item.SubItems(propertyIndexInColumns).Text.Equals(selectedPropertyFilter.Value) Then
+                            ' Equals is exact and case-sensitive. The cell text is trimmed as the
+                            ' combo's choices are.
+                            If item.SubItems(propertyIndexInColumns).Text.Trim.Equals(selectedPropertyFilter.Value) Then
                                 ' Tag must hold the component ID as a String, because
                                 ' BuildCustomPropertiesFilteredComponentList reads each entry as a
                                 ' String to build its WHERE clause.
@@ -133,7 +133,7 @@ Partial Public Class frmMain
                             ' Column 0 holds its value in item.Text rather than in a later
                             ' subitem.
                             If componentProperty.Key = 0 Then
-                                If item.Text.Equals(componentProperty.Value) Then
+                                If item.Text.Trim.Equals(componentProperty.Value) Then
                                     listItemEvaluation = True
                                     Continue For
                                 Else
@@ -141,7 +141,7 @@ Partial Public Class frmMain
                                     Exit For
                                 End If
 
-                            ElseIf item.SubItems(componentProperty.Key).Text.Equals(componentProperty.Value) Then
+                            ElseIf item.SubItems(componentProperty.Key).Text.Trim.Equals(componentProperty.Value) Then
                                 listItemEvaluation = True
                             Else
                                 listItemEvaluation = False
@@ -156,10 +156,14 @@ Partial Public Class frmMain
                     Next
                 End If
 
-                ' An empty result only clears the rows. Menu states and the count label are
-                ' updated only by BuildCustomPropertiesFilteredComponentList.
+                ' An empty result clears the rows. The File and context menus, the count label, the
+                ' title and the panel are then set for an empty list.
                 If filteredList Is Nothing Or filteredList.Count = 0 Then
                     ComponentList.Items.Clear()
+                    mnuFile_Click(Me, EventArgs.Empty)
+                    lblCount.Text = "0/0"
+                    Me.Text = AppName & " " & cwLanguage.clsLanguage.langStr(333)
+                    ctlComponent.ClearControl()
                 Else
                     BuildCustomPropertiesFilteredComponentList(filteredList)
                 End If
@@ -621,18 +625,21 @@ Jump:
             For Each cb In cbBoxControls
                 If cb.Tag.Equals("cbFilter_" & header.Text) Then
                     cbBoxControls.Remove(cb)
+                    cb.Dispose()
                     Exit For
                 End If
             Next
             For Each btn In filterBtnControls
                 If btn.Tag.Equals("btnFilter_" & header.Text) Then
                     filterBtnControls.Remove(btn)
+                    btn.Dispose()
                     Exit For
                 End If
             Next
             For Each clearBtn In clearFilterBtnControls
                 If clearBtn.Tag.Equals("btnClearFilter_" & header.Text) Then
                     clearFilterBtnControls.Remove(clearBtn)
+                    clearBtn.Dispose()
                     Exit For
                 End If
             Next

@@ -34,6 +34,7 @@ Partial Public Class frmMain
           ' The list is changed while being enumerated, so the loop must leave at once with Exit
           ' For; the next MoveNext of the ArrayList enumerator would throw.
           cbBoxControls.Remove(cb)
+          cb.Dispose()
           cbBox = New ComboBox
           cbBox.Name = "cbFilter_" & newHeader.Text
           cbBox.Tag = "cbFilter_" & newHeader.Text
@@ -51,6 +52,7 @@ Partial Public Class frmMain
       For Each b As Button In filterBtnControls
         If b.Tag.Equals("btnFilter_" & oldHeader.Text) Then
           filterBtnControls.Remove(b)
+          b.Dispose()
           btn = New Button
           btn.Name = "btnFilter_" & newHeader.Text
           btn.Tag = "btnFilter_" & newHeader.Text
@@ -72,6 +74,7 @@ Partial Public Class frmMain
       For Each b As Button In clearFilterBtnControls
         If b.Tag.Equals("btnClearFilter_" & oldHeader.Text) Then
           clearFilterBtnControls.Remove(b)
+          b.Dispose()
           btn = New Button
           btn.Name = "btnClearFilter_" & newHeader.Text
           btn.Tag = "btnClearFilter_" & newHeader.Text

@@ -245,7 +245,7 @@ Namespace Global.cwDatabase
         ''' property name, custom ones by name, adding missing custom names); components that
         ''' FindComponent finds are skipped. False when the file is not a library.
         ''' </summary>
-        Public Function ImportDBItems(ByVal databaseFile As String, ByRef ReadCount As Integer, ByRef ExistingCount As Integer, ByRef ImportedCount As Integer) As Boolean
+        Public Function ImportDBItems(ByVal databaseFile As String, ByRef ExistingCount As Integer, ByRef ReadCount As Integer, ByRef ImportedCount As Integer) As Boolean
             Dim components() As clsComponent
             Dim propertyValues, customValues As List(Of Object())
             ReadCount = 0

@@ -126,18 +126,18 @@ Public Class LibraryTests
             db.SetupCWLibrary(original, True)
 
             Assert.True(db.IsTableExists(otherFile))
-            Assert.True(db.ImportDBItems(otherFile, read, existing, imported))
+            Assert.True(db.ImportDBItems(otherFile, existing, read, imported))
             Assert.Equal({2, 1, 1}, {read, existing, imported})
             Dim c As clsComponent = Found("M2" & u, "1", "0")
             Assert.Equal("Acme", db.GetComponentPropertiesValue(CInt(c.ID), db.GetAllProperties()(1).Key))
             Assert.Equal("gold", db.GetCustomComponentPropertiesValue(CInt(c.ID), CustomKey("Finish" & u)))
-            Assert.True(db.ImportDBItems(otherFile, read, existing, imported))
+            Assert.True(db.ImportDBItems(otherFile, existing, read, imported))
             Assert.Equal({2, 2, 0}, {read, existing, imported})
 
             Dim notLibrary As String = Path.Combine(other, "notes.db")
             File.WriteAllText(notLibrary, "not a database")
             Assert.False(db.IsTableExists(notLibrary))
-            Assert.False(db.ImportDBItems(notLibrary, read, existing, imported))
+            Assert.False(db.ImportDBItems(notLibrary, existing, read, imported))
         Finally
             db.SetupCWLibrary(original, True)
         End Try

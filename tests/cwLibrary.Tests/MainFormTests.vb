@@ -235,7 +235,7 @@ Public Class MainFormTests
                                  "P10" & u & ",PN10,lib/,p10.prt,cfg,2.5,7,R,3,0", "P13" & u & ",PN13,lib/,p13.prt,cfg,2.5,7,R,3,0,1.5,2.5,90",
                                  "P14" & u & ",PN14,lib/,p14.prt,cfg,2.5,7,R,3,0,1.5,2.5,90,0.5", "P15" & u & ",PN15,lib/,p15.prt,cfg,2.5,7,R,3,0,1.5,2.5,90,0.5,RES",
                                  full, "three,fields,only"})
-        File.WriteAllText(xrf, "x1" & u & "=lib\x1.prt|Top")
+        File.WriteAllLines(xrf, {"x1" & u & "=lib\x1.prt|Top", "2x" & u & "=lib\x2.prt"})
         form = UI.OpenMain()
 
         UI.Answer(UI.ChooseFile(csv), UI.Click("Yes"), UI.Click("OK"))
@@ -246,7 +246,8 @@ Public Class MainFormTests
         UI.Answer(UI.ChooseFile(xrf, 5), UI.Click("OK"))
         Menu("mnuFromText")
         Dim x1 As clsComponent = Stored(("x1" & u).ToUpper)
-        Assert.Equal({"lib\", "x1.prt", "Top", "1"}, {x1.ShortPath, x1.FileName, x1.CADConfig, x1.CADSystem.ToString})
+        Assert.Equal({"lib\", "x1.prt", "Top", "1", "x"}, {x1.ShortPath, x1.FileName, x1.CADConfig, x1.CADSystem.ToString, x1.RefDesPrefix})
+        Assert.Equal("N", Stored(("2x" & u).ToUpper).RefDesPrefix)
         Assert.Contains(("x1" & u).ToUpper, Rows())
 
         UI.Answer(UI.ChooseFile(exported, 2), UI.Click("OK"))
@@ -340,6 +341,7 @@ Public Class MainFormTests
         Ctl(Of Button)("btnClearComponentSearch").PerformClick()
         UI.Pump(150)
         Assert.Contains("Q1x" & u, Rows())
+        Assert.True(box.Focused)
 
         box.Text = "y" & u
         box.Focus()
