@@ -156,14 +156,11 @@ Partial Public Class frmMain
                     Next
                 End If
 
-                ' An empty result clears the rows. The File and context menus, the count label, the
-                ' title and the panel are then set for an empty list.
+                ' An empty result clears the rows, and BuildCustomPropertiesFilteredComponentList
+                ' then sets the menus, count label, title and panel for an empty list.
                 If filteredList Is Nothing Or filteredList.Count = 0 Then
                     ComponentList.Items.Clear()
-                    mnuFile_Click(Me, EventArgs.Empty)
-                    lblCount.Text = "0/0"
-                    Me.Text = AppName & " " & cwLanguage.clsLanguage.langStr(333)
-                    ctlComponent.ClearControl()
+                    BuildCustomPropertiesFilteredComponentList(filteredList)
                 Else
                     BuildCustomPropertiesFilteredComponentList(filteredList)
                 End If
@@ -220,7 +217,8 @@ Partial Public Class frmMain
             whereStatement = whereStatement & ")"
 
             'Next, we call the database to return any components that match our search request
-            Components = objDatabase.GetCustomPropertyFilteredComponents(whereStatement, List)
+            ' With no IDs the database is not asked, and the list stays empty.
+            If componentIDs.Count > 0 Then Components = objDatabase.GetCustomPropertyFilteredComponents(whereStatement, List)
 
             'Now, we add to the list view the returned components
             If List = True And Components IsNot Nothing Then
