@@ -35,7 +35,7 @@ Partial Public Class frmMain
         Dim hScrollPos As Integer = 0
         Dim gap As Integer = 0
         ' Reassigned before any use, once the resized column is known.
-        Dim iteamCount As Integer = ComponentList.Columns(resizedColIndex).Width
+        Dim columnsTotalWidth As Integer = ComponentList.Columns(resizedColIndex).Width
         Dim widthCountAfter As Integer
         Dim x As Integer
         Dim u As Integer
@@ -150,7 +150,7 @@ Partial Public Class frmMain
                 gap = 0
 
                 '********************* calculate the scroll value for dragging the scrollbar *********************
-                iteamCount = ComponentList.Columns(resizedColIndex).Width
+                columnsTotalWidth = ComponentList.Columns(resizedColIndex).Width
                 startIndex = resizedColIndex + 1
 
                 ' In this branch the columns to the right only trigger repositioning with the
@@ -158,7 +158,7 @@ Partial Public Class frmMain
                 ' for other columns.
                 For x = startIndex To totalCount - 1
                     gap = gap + ComponentList.Columns(x - 1).Width
-                    iteamCount = iteamCount + ComponentList.Columns(x).Width
+                    columnsTotalWidth = columnsTotalWidth + ComponentList.Columns(x).Width
                     If SplitContainerMain.Panel1.Controls.ContainsKey(String.Concat("cbFilter_", ComponentList.Columns(x).Text)) Then
                         hScrollPos = ComponentList.HScrollPos
                         SetFilterControlPositionsAfterHScroll(hScrollPos)
@@ -182,7 +182,7 @@ Partial Public Class frmMain
                 Next
 
                 gap = widthCountAfter
-                iteamCount = widthCountAfter
+                columnsTotalWidth = widthCountAfter
 
                 If ComponentList.Columns(e.ColumnIndex).Width < 40 Then
                     If SplitContainerMain.Panel1.Controls.ContainsKey(String.Concat("cbFilter_", ComponentList.Columns(e.ColumnIndex).Text)) Then
@@ -266,7 +266,7 @@ Partial Public Class frmMain
                     '********************* calculate the scroll value for dragging the scrollbar *********************
                     startIndex = e.ColumnIndex + 1
                     For u = startIndex To totalCount - 1
-                        iteamCount = iteamCount + ComponentList.Columns(u).Width
+                        columnsTotalWidth = columnsTotalWidth + ComponentList.Columns(u).Width
                         ' Columns to the right follow the same 40 px rule and the same button
                         ' states as the resized column, but their combo width is left unchanged.
                         If ComponentList.Columns(u).Width < 40 Then

@@ -286,8 +286,8 @@ Partial Public Class frmMain
 
             objAddPropertyColumn.Text = cwLanguage.clsLanguage.langStr(2142) '"Delete column"
             objAddPropertyColumn.lblAvailableProperties.Text = cwLanguage.clsLanguage.langStr(2143)
-            Dim toolTipShowSwDoc18 As New ToolTip()
-            toolTipShowSwDoc18.SetToolTip(objAddPropertyColumn.cbAddColumn, cwLanguage.clsLanguage.langStr(2136))
+            Dim columnComboToolTip As New ToolTip()
+            columnComboToolTip.SetToolTip(objAddPropertyColumn.cbAddColumn, cwLanguage.clsLanguage.langStr(2136))
 
             objAddPropertyColumn.cbAddColumn.Items.Clear()
             lCustomProps = objDatabase.GetAllCustomProperties()
@@ -408,7 +408,7 @@ Partial Public Class frmMain
                 objAddPropertyColumn.Dispose()
                 objAddPropertyColumn.Close()
             End If
-            toolTipShowSwDoc18.Dispose()
+            columnComboToolTip.Dispose()
         Catch ex As Exception
             MessageBox.Show(ex.ToString)
         Finally

@@ -55,7 +55,7 @@ Partial Public Class frmMain
             'When filtered, react based on the numbers of filters active
 
             'First we'll check if there any property filters set other than the standard properties.  The standard properties are ID, Description, Classification, Component Type, Category
-            Dim numOfsSupportedPropertyFilters As Integer = 0
+            Dim numOfSupportedPropertyFilters As Integer = 0
             Dim supportedPropFilterList As List(Of KeyValuePair(Of String, String)) = New List(Of KeyValuePair(Of String, String))
 
             For Each kvPair As KeyValuePair(Of String, String) In filterList
@@ -66,18 +66,18 @@ Partial Public Class frmMain
                         kvPair.Key.Equals(cwLanguage.clsLanguage.langStr(2125)) Or
                         kvPair.Key.Equals(cwLanguage.clsLanguage.langStr(812)) Or
                         kvPair.Key.Equals(cwLanguage.clsLanguage.langStr(337))) Then
-                    numOfsSupportedPropertyFilters = numOfsSupportedPropertyFilters + 1
+                    numOfSupportedPropertyFilters = numOfSupportedPropertyFilters + 1
                     supportedPropFilterList.Add(New KeyValuePair(Of String, String)(kvPair.Key, kvPair.Value))
                 End If
             Next
 
             Dim filteredList As ArrayList = New ArrayList()
-            If numOfsSupportedPropertyFilters <> 0 Then
+            If numOfSupportedPropertyFilters <> 0 Then
 
                 ' With exactly one filter set, and that one a custom property, only that column is
                 ' matched. Any other mix, including standard columns alongside a custom one, goes
                 ' through the combined loop below.
-                If numOfsSupportedPropertyFilters = 1 And filterList.Count = 1 Then
+                If numOfSupportedPropertyFilters = 1 And filterList.Count = 1 Then
                     Dim propertyIndexInColumns As Integer = -1
                     Dim selectedPropertyFilter As KeyValuePair(Of String, String) = supportedPropFilterList(0)
 
@@ -112,11 +112,11 @@ Partial Public Class frmMain
                     Dim filterSettings As List(Of KeyValuePair(Of Integer, String)) = New List(Of KeyValuePair(Of Integer, String))
                     ' Maps each filter to its column index. A filter whose header is not found is
                     ' dropped, and the first header with matching text wins.
-                    For Each sdnklListKvp As KeyValuePair(Of String, String) In filterList
+                    For Each filterKvp As KeyValuePair(Of String, String) In filterList
                         For Each item As Windows.Forms.ColumnHeader In columns
-                            If sdnklListKvp.Key.Equals(item.Text) Then
+                            If filterKvp.Key.Equals(item.Text) Then
                                 'Add the property field number and desired value to the filtered list
-                                filterSettings.Add(New KeyValuePair(Of Integer, String)(item.Index, sdnklListKvp.Value))
+                                filterSettings.Add(New KeyValuePair(Of Integer, String)(item.Index, filterKvp.Value))
                                 Exit For
                             End If
                         Next
@@ -194,7 +194,7 @@ Partial Public Class frmMain
     ''' </summary>
     Private Sub BuildCustomPropertiesFilteredComponentList(componentIDs As ArrayList)
         Dim Components() As cwUDTDEF.clsComponent = Nothing
-        Dim List As Boolean = False
+        Dim wasCompleted As Boolean = False
         Dim whereStatement As String
 
         Try
@@ -218,10 +218,10 @@ Partial Public Class frmMain
 
             'Next, we call the database to return any components that match our search request
             ' With no IDs the database is not asked, and the list stays empty.
-            If componentIDs.Count > 0 Then Components = objDatabase.GetCustomPropertyFilteredComponents(whereStatement, List)
+            If componentIDs.Count > 0 Then Components = objDatabase.GetCustomPropertyFilteredComponents(whereStatement, wasCompleted)
 
             'Now, we add to the list view the returned components
-            If List = True And Components IsNot Nothing Then
+            If wasCompleted = True And Components IsNot Nothing Then
                 For x As Integer = 0 To UBound(Components)
                     Dim itm As New ListViewItem
                     RefreshComponentListItem(itm, Components(x), False)
@@ -277,20 +277,20 @@ Partial Public Class frmMain
     Private Sub FilterButton_Click(sender As Object, e As EventArgs)
         ' The sender's Tag holds the button name, "btnFilter_" plus the header text. It is matched
         ' against each header ignoring case.
-        Dim sdnklBtn As String = CType(sender, Windows.Forms.Button).Tag.ToString
+        Dim buttonName As String = CType(sender, Windows.Forms.Button).Tag.ToString
         Dim columns As Windows.Forms.ListView.ColumnHeaderCollection = ComponentList.Columns
-        Dim sdnklCB As Windows.Forms.ComboBox
+        Dim filterCombo As Windows.Forms.ComboBox
         Dim listViewItems As ListView.ListViewItemCollection
         Dim subItemValue As String
 
         Try
             For Each header As Windows.Forms.ColumnHeader In columns
-                If ("btnFilter_" & header.Text).ToUpper.Equals(sdnklBtn.ToUpper) Then
+                If ("btnFilter_" & header.Text).ToUpper.Equals(buttonName.ToUpper) Then
                     If SplitContainerMain.Panel1.Controls.ContainsKey("cbFilter_" & header.Text) Then
                         SplitContainerMain.Panel1.Controls(("cbFilter_" & header.Text)).Enabled = True
                         SplitContainerMain.Panel1.Controls(("cbFilter_" & header.Text)).Show()
 
-                        sdnklCB = CType(SplitContainerMain.Panel1.Controls(("cbFilter_" & header.Text)), Windows.Forms.ComboBox)
+                        filterCombo = CType(SplitContainerMain.Panel1.Controls(("cbFilter_" & header.Text)), Windows.Forms.ComboBox)
 
                         'Build a temp list of items to add filter data from
                         'List the components and add their value to the combobox items if its not a dup or a blank record
@@ -307,7 +307,7 @@ Partial Public Class frmMain
                                 ' Values are trimmed, blanks are skipped and duplicates are
                                 ' dropped. Contains is case-sensitive, so "Steel" and "STEEL" both
                                 ' appear.
-                                If Not sdnklCB.Items.Contains(subItemValue) And subItemValue <> "" Then sdnklCB.Items.Add(subItemValue)
+                                If Not filterCombo.Items.Contains(subItemValue) And subItemValue <> "" Then filterCombo.Items.Add(subItemValue)
                             Next 'End Component List Loop
                         Else
                             For Each item As ListViewItem In listViewItems
@@ -315,7 +315,7 @@ Partial Public Class frmMain
                                 subItemValue = item.SubItems(header.Index).Text
                                 subItemValue = subItemValue.Trim
 
-                                If Not sdnklCB.Items.Contains(subItemValue) And subItemValue <> "" Then sdnklCB.Items.Add(subItemValue)
+                                If Not filterCombo.Items.Contains(subItemValue) And subItemValue <> "" Then filterCombo.Items.Add(subItemValue)
                             Next 'End Component List Loop
                         End If
                     End If
@@ -350,14 +350,14 @@ Partial Public Class frmMain
     ''' box text again.
     ''' </summary>
     Private Sub ClearFilterButton_Click(sender As Object, e As EventArgs)
-        Dim sdnklBtn As String = CType(sender, Windows.Forms.Button).Tag.ToString
+        Dim buttonName As String = CType(sender, Windows.Forms.Button).Tag.ToString
         Dim columns As Windows.Forms.ListView.ColumnHeaderCollection = ComponentList.Columns
         Dim searchText As String
         Dim tempClone As ListViewItem
 
         Try
             For Each header As Windows.Forms.ColumnHeader In columns
-                If ("btnClearFilter_" & header.Text).ToUpper.Equals(sdnklBtn.ToUpper) Then
+                If ("btnClearFilter_" & header.Text).ToUpper.Equals(buttonName.ToUpper) Then
                     If SplitContainerMain.Panel1.Controls.ContainsKey("cbFilter_" & header.Text) Then
                         SplitContainerMain.Panel1.Controls(("cbFilter_" & header.Text)).Enabled = False
                         SplitContainerMain.Panel1.Controls(("cbFilter_" & header.Text)).Hide()

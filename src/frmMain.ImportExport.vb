@@ -348,11 +348,11 @@ Partial Public Class frmMain
         End Try
     End Function
 
-    Private Function ImportFromFolder2() As Boolean
-        Dim F_wizard As New cwSetupWizardGui.compWizForm
+    Private Function ImportFromFolderWithWizard() As Boolean
+        Dim wizardForm As New cwSetupWizardGui.compWizForm
         Try
             ' Any result other than Cancel counts as success.
-            If F_wizard.ShowDialog = DialogResult.Cancel Then Return False
+            If wizardForm.ShowDialog = DialogResult.Cancel Then Return False
             Return True
         Catch ex As Exception
             MessageBoxEx.Show((langStr(1037, AppName) + " " + ex.Message), AppName, MessageBoxButtons.OK, MessageBoxIcon.Exclamation)
@@ -452,7 +452,7 @@ Partial Public Class frmMain
         Dim objFileStream As System.IO.StreamWriter = Nothing
         Dim strFilename As String
         Dim FieldSeparator As String
-        Dim exportAll As Boolean
+        Dim wasCompleted As Boolean
         Dim PropertiesList As List(Of KeyValuePair(Of Integer, String)) = Nothing
         Dim CustomPropertiesList As List(Of KeyValuePair(Of Integer, String)) = Nothing
 
@@ -461,10 +461,10 @@ Partial Public Class frmMain
         CustomPropertiesList = objDatabase.GetAllCustomProperties
         Try
 
-            dbComponents = objDatabase.GetAllComponents(exportAll)
-            ' Export goes on only when exportAll comes back True. Otherwise the method returns
+            dbComponents = objDatabase.GetAllComponents(wasCompleted)
+            ' Export goes on only when wasCompleted comes back True. Otherwise the method returns
             ' with no dialog or message.
-            If exportAll = False Then Exit Sub
+            If wasCompleted = False Then Exit Sub
 
             objExportFile.Title = langStr(346)
             objExportFile.Filter = langStr(1088) & " (*.csv)|*.csv|" & langStr(1089) & " (*.csv)|*.csv|" & langStr(1090) & " (*.txt) |*.txt"

@@ -256,20 +256,20 @@ Partial Public Class frmMain
 
 #End Region
 
-#Region "Custom Propert-y"
+#Region "Custom Property"
     ''' <summary>
     ''' The dialog lists the visible standard properties first and the custom properties after them.
     ''' A name matching an existing column, ignoring case, is rejected, and %1 in the message is
     ''' replaced by that name.
     ''' </summary>
     Private Sub btnAddNewPropertyColumn_Click(ByVal sender As Object, ByVal e As EventArgs) Handles btnAddNewPropertyColumn.Click
-        Dim iPropertyTable As Generic.List(Of KeyValuePair(Of Integer, String)) = Nothing
+        Dim customPropertyTable As Generic.List(Of KeyValuePair(Of Integer, String)) = Nothing
         Dim bFound As Boolean = False
         Dim arrPropertyArray As New ArrayList
-        Dim iErrMessage As String = clsLanguage.langStr(2126)
+        Dim sameColumnNameMsg As String = clsLanguage.langStr(2126)
 
         ctlComponent.GetVisiblePropertiesForColumn(arrPropertyArray)
-        iPropertyTable = objDatabase.GetAllCustomProperties()
+        customPropertyTable = objDatabase.GetAllCustomProperties()
         If objAddPropertyColumn Is Nothing OrElse objAddPropertyColumn.IsDisposed Then
             objAddPropertyColumn = New frmAddPropertyColumn
         End If
@@ -278,8 +278,8 @@ Partial Public Class frmMain
         For Each propertyArrayItem As String In arrPropertyArray
             objAddPropertyColumn.cbAddColumn.Items.Add(propertyArrayItem)
         Next
-        If iPropertyTable IsNot Nothing Then
-            For Each kvp In iPropertyTable
+        If customPropertyTable IsNot Nothing Then
+            For Each kvp In customPropertyTable
                 objAddPropertyColumn.cbAddColumn.Items.Add(kvp.Value)
             Next
         End If
@@ -298,8 +298,8 @@ Partial Public Class frmMain
                     End If
                 Next
                 If bFound Then
-                    iErrMessage = iErrMessage.Replace("%1", addColumn.Text)
-                    MessageBox.Show(iErrMessage)
+                    sameColumnNameMsg = sameColumnNameMsg.Replace("%1", addColumn.Text)
+                    MessageBox.Show(sameColumnNameMsg)
                 Else
                     ' The header must be added before BuildComponentList so the new column is
                     ' filled with values. The copy taken afterwards is the base that the filter

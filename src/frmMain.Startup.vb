@@ -60,8 +60,8 @@ Partial Public Class frmMain
         ' The picture takes the clear button's exact bounds and the button is sent back, so the
         ' picture covers the button.
         btnClearComponentSearch.SendToBack()
-        Dim pass1 As Rectangle = btnClearComponentSearch.Bounds
-        PictureSearch.SetBounds(pass1.X, pass1.Y, pass1.Width, pass1.Height)
+        Dim clearButtonBounds As Rectangle = btnClearComponentSearch.Bounds
+        PictureSearch.SetBounds(clearButtonBounds.X, clearButtonBounds.Y, clearButtonBounds.Width, clearButtonBounds.Height)
         PictureSearch.Show()
         Dim ctrlNewToolTip As ToolTip = New ToolTip()
         ctrlNewToolTip.SetToolTip(btnAddNewPropertyColumn, langStr(2137))
@@ -345,7 +345,7 @@ Partial Public Class frmMain
     Private Sub BuildComponentList(ByVal CheckPaths As Boolean)
         '---------------------------------------------------------------------------------
         Dim objComponentArray() As clsComponent
-        Dim PartReadOnly As Boolean
+        Dim wasCompleted As Boolean
 
         Try
             ' This setting always turns the path check off, whatever the caller passed.
@@ -359,11 +359,11 @@ Partial Public Class frmMain
             ' Lets the feedback label paint before the possibly long read.
             Application.DoEvents()
 
-            objComponentArray = objDatabase.GetAllComponents(PartReadOnly)
+            objComponentArray = objDatabase.GetAllComponents(wasCompleted)
 
-            ' Rows are added only when PartReadOnly is True after GetAllComponents. Otherwise the
+            ' Rows are added only when wasCompleted is True after GetAllComponents. Otherwise the
             ' list stays empty and the menus below are disabled.
-            If PartReadOnly Then
+            If wasCompleted Then
                 If CheckPaths = True Then
                     lblFeedback.Text = langStr(338) 'Checking for missing files
                     Refresh()
