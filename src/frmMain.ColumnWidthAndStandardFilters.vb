@@ -32,7 +32,6 @@ Partial Public Class frmMain
         Dim totalCount As Integer = 0
         Dim widthCount As Integer = 0
         Dim resizedColIndex As Integer = 0
-        Dim hScrollPos As Integer = 0
         Dim gap As Integer = 0
         ' Reassigned before any use, once the resized column is known.
         Dim columnsTotalWidth As Integer = ComponentList.Columns(resizedColIndex).Width
@@ -64,7 +63,7 @@ Partial Public Class frmMain
                     If SplitContainerMain.Panel1.Controls.ContainsKey(String.Concat("cbFilter_", ComponentList.Columns(resizedColIndex).Text)) Then
                         ' The combo is kept 25 px narrower than the column, e.g. a 120 px column
                         ' gives a 95 px combo.
-                        SplitContainerMain.Panel1.Controls(String.Concat("cbFilter_", ComponentList.Columns(resizedColIndex).Text)).Width = CType(widthCount - 25, Integer)
+                        SplitContainerMain.Panel1.Controls(String.Concat("cbFilter_", ComponentList.Columns(resizedColIndex).Text)).Width = widthCount - 25
                         SplitContainerMain.Panel1.Controls(String.Concat("cbFilter_", ComponentList.Columns(resizedColIndex).Text)).Refresh()
                         SplitContainerMain.Panel1.Controls(String.Concat("cbFilter_", ComponentList.Columns(resizedColIndex).Text)).Hide()
                     ElseIf Me.cbBoxControls.Count <> 0 Then
@@ -72,18 +71,16 @@ Partial Public Class frmMain
                     End If
 
                     If SplitContainerMain.Panel1.Controls.ContainsKey(String.Concat("btnClearFilter_", ComponentList.Columns(resizedColIndex).Text)) Then
-                        hScrollPos = ComponentList.HScrollPos
                         ' Each control found by name is repositioned for the list's current
                         ' HScrollPos before it is shown or hidden.
-                        SetFilterControlPositionsAfterHScroll(hScrollPos)
+                        SetFilterControlPositionsAfterHScroll(ComponentList.HScrollPos)
                         SplitContainerMain.Panel1.Controls(String.Concat("btnClearFilter_", ComponentList.Columns(resizedColIndex).Text)).Hide()
                     ElseIf Me.clearFilterBtnControls.Count <> 0 Then
                         CType(clearFilterBtnControls(resizedColIndex), System.Windows.Forms.Button).Hide()
                     End If
 
                     If SplitContainerMain.Panel1.Controls.ContainsKey(String.Concat("btnFilter_", ComponentList.Columns(resizedColIndex).Text)) Then
-                        hScrollPos = ComponentList.HScrollPos
-                        SetFilterControlPositionsAfterHScroll(hScrollPos)
+                        SetFilterControlPositionsAfterHScroll(ComponentList.HScrollPos)
                         SplitContainerMain.Panel1.Controls(String.Concat("btnFilter_", ComponentList.Columns(resizedColIndex).Text)).Hide()
                     ElseIf Me.filterBtnControls.Count <> 0 Then
                         CType(filterBtnControls(resizedColIndex), System.Windows.Forms.Button).Hide()
@@ -97,7 +94,7 @@ Partial Public Class frmMain
                     If SplitContainerMain.Panel1.Controls.ContainsKey(String.Concat("btnFilter_", ComponentList.Columns(resizedColIndex).Text)) Then
                         If SplitContainerMain.Panel1.Controls(String.Concat("btnFilter_", ComponentList.Columns(resizedColIndex).Text)).Enabled Then
                             If SplitContainerMain.Panel1.Controls.ContainsKey(String.Concat("cbFilter_", ComponentList.Columns(resizedColIndex).Text)) Then
-                                SplitContainerMain.Panel1.Controls(String.Concat("cbFilter_", ComponentList.Columns(resizedColIndex).Text)).Width = CType(widthCount - 25, Integer)
+                                SplitContainerMain.Panel1.Controls(String.Concat("cbFilter_", ComponentList.Columns(resizedColIndex).Text)).Width = widthCount - 25
                                 SplitContainerMain.Panel1.Controls(String.Concat("cbFilter_", ComponentList.Columns(resizedColIndex).Text)).Refresh()
                                 SplitContainerMain.Panel1.Controls(String.Concat("cbFilter_", ComponentList.Columns(resizedColIndex).Text)).Hide()
                             ElseIf Me.cbBoxControls.Count <> 0 Then
@@ -105,23 +102,21 @@ Partial Public Class frmMain
                             End If
 
                             If SplitContainerMain.Panel1.Controls.ContainsKey(String.Concat("btnClearFilter_", ComponentList.Columns(resizedColIndex).Text)) Then
-                                hScrollPos = ComponentList.HScrollPos
-                                SetFilterControlPositionsAfterHScroll(hScrollPos)
+                                SetFilterControlPositionsAfterHScroll(ComponentList.HScrollPos)
                                 SplitContainerMain.Panel1.Controls(String.Concat("btnClearFilter_", ComponentList.Columns(resizedColIndex).Text)).Hide()
                             ElseIf Me.clearFilterBtnControls.Count <> 0 Then
                                 CType(clearFilterBtnControls(resizedColIndex), System.Windows.Forms.Button).Hide()
                             End If
 
                             If SplitContainerMain.Panel1.Controls.ContainsKey(String.Concat("btnFilter_", ComponentList.Columns(resizedColIndex).Text)) Then
-                                hScrollPos = ComponentList.HScrollPos
-                                SetFilterControlPositionsAfterHScroll(hScrollPos)
+                                SetFilterControlPositionsAfterHScroll(ComponentList.HScrollPos)
                                 SplitContainerMain.Panel1.Controls(String.Concat("btnFilter_", ComponentList.Columns(resizedColIndex).Text)).Show()
                             ElseIf Me.filterBtnControls.Count <> 0 Then
                                 CType(filterBtnControls(resizedColIndex), System.Windows.Forms.Button).Show()
                             End If
                         Else
                             If SplitContainerMain.Panel1.Controls.ContainsKey(String.Concat("cbFilter_", ComponentList.Columns(resizedColIndex).Text)) Then
-                                SplitContainerMain.Panel1.Controls(String.Concat("cbFilter_", ComponentList.Columns(resizedColIndex).Text)).Width = CType(widthCount - 25, Integer)
+                                SplitContainerMain.Panel1.Controls(String.Concat("cbFilter_", ComponentList.Columns(resizedColIndex).Text)).Width = widthCount - 25
                                 SplitContainerMain.Panel1.Controls(String.Concat("cbFilter_", ComponentList.Columns(resizedColIndex).Text)).Refresh()
                                 SplitContainerMain.Panel1.Controls(String.Concat("cbFilter_", ComponentList.Columns(resizedColIndex).Text)).Show()
                             ElseIf Me.cbBoxControls.Count <> 0 Then
@@ -129,16 +124,14 @@ Partial Public Class frmMain
                             End If
 
                             If SplitContainerMain.Panel1.Controls.ContainsKey(String.Concat("btnClearFilter_", ComponentList.Columns(resizedColIndex).Text)) Then
-                                hScrollPos = ComponentList.HScrollPos
-                                SetFilterControlPositionsAfterHScroll(hScrollPos)
+                                SetFilterControlPositionsAfterHScroll(ComponentList.HScrollPos)
                                 SplitContainerMain.Panel1.Controls(String.Concat("btnClearFilter_", ComponentList.Columns(resizedColIndex).Text)).Show()
                             ElseIf Me.clearFilterBtnControls.Count <> 0 Then
                                 CType(clearFilterBtnControls(resizedColIndex), System.Windows.Forms.Button).Show()
                             End If
 
                             If SplitContainerMain.Panel1.Controls.ContainsKey(String.Concat("btnFilter_", ComponentList.Columns(resizedColIndex).Text)) Then
-                                hScrollPos = ComponentList.HScrollPos
-                                SetFilterControlPositionsAfterHScroll(hScrollPos)
+                                SetFilterControlPositionsAfterHScroll(ComponentList.HScrollPos)
                                 SplitContainerMain.Panel1.Controls(String.Concat("btnFilter_", ComponentList.Columns(resizedColIndex).Text)).Hide()
                             ElseIf Me.filterBtnControls.Count <> 0 Then
                                 CType(filterBtnControls(resizedColIndex), System.Windows.Forms.Button).Hide()
@@ -160,16 +153,13 @@ Partial Public Class frmMain
                     gap = gap + ComponentList.Columns(x - 1).Width
                     columnsTotalWidth = columnsTotalWidth + ComponentList.Columns(x).Width
                     If SplitContainerMain.Panel1.Controls.ContainsKey(String.Concat("cbFilter_", ComponentList.Columns(x).Text)) Then
-                        hScrollPos = ComponentList.HScrollPos
-                        SetFilterControlPositionsAfterHScroll(hScrollPos)
+                        SetFilterControlPositionsAfterHScroll(ComponentList.HScrollPos)
                     End If
                     If SplitContainerMain.Panel1.Controls.ContainsKey(String.Concat("btnClearFilter_", ComponentList.Columns(x).Text)) Then
-                        hScrollPos = ComponentList.HScrollPos
-                        SetFilterControlPositionsAfterHScroll(hScrollPos)
+                        SetFilterControlPositionsAfterHScroll(ComponentList.HScrollPos)
                     End If
                     If SplitContainerMain.Panel1.Controls.ContainsKey(String.Concat("btnFilter_", ComponentList.Columns(x).Text)) Then
-                        hScrollPos = ComponentList.HScrollPos
-                        SetFilterControlPositionsAfterHScroll(hScrollPos)
+                        SetFilterControlPositionsAfterHScroll(ComponentList.HScrollPos)
                     End If
                 Next
 
@@ -186,22 +176,20 @@ Partial Public Class frmMain
 
                 If ComponentList.Columns(e.ColumnIndex).Width < 40 Then
                     If SplitContainerMain.Panel1.Controls.ContainsKey(String.Concat("cbFilter_", ComponentList.Columns(e.ColumnIndex).Text)) Then
-                        SplitContainerMain.Panel1.Controls(String.Concat("cbFilter_", ComponentList.Columns(e.ColumnIndex).Text)).Width = CType(widthCount - 25, Integer)
+                        SplitContainerMain.Panel1.Controls(String.Concat("cbFilter_", ComponentList.Columns(e.ColumnIndex).Text)).Width = widthCount - 25
                         SplitContainerMain.Panel1.Controls(String.Concat("cbFilter_", ComponentList.Columns(e.ColumnIndex).Text)).Refresh()
                         SplitContainerMain.Panel1.Controls(String.Concat("cbFilter_", ComponentList.Columns(e.ColumnIndex).Text)).Hide()
                     ElseIf Me.cbBoxControls.Count <> 0 Then
                         CType(cbBoxControls(e.ColumnIndex), System.Windows.Forms.ComboBox).Hide()
                     End If
                     If SplitContainerMain.Panel1.Controls.ContainsKey(String.Concat("btnClearFilter_", ComponentList.Columns(e.ColumnIndex).Text)) Then
-                        hScrollPos = ComponentList.HScrollPos
-                        SetFilterControlPositionsAfterHScroll(hScrollPos)
+                        SetFilterControlPositionsAfterHScroll(ComponentList.HScrollPos)
                         SplitContainerMain.Panel1.Controls(String.Concat("btnClearFilter_", ComponentList.Columns(e.ColumnIndex).Text)).Hide()
                     ElseIf Me.clearFilterBtnControls.Count <> 0 Then
                         CType(clearFilterBtnControls(e.ColumnIndex), System.Windows.Forms.Button).Hide()
                     End If
                     If SplitContainerMain.Panel1.Controls.ContainsKey(String.Concat("btnFilter_", ComponentList.Columns(e.ColumnIndex).Text)) Then
-                        hScrollPos = ComponentList.HScrollPos
-                        SetFilterControlPositionsAfterHScroll(hScrollPos)
+                        SetFilterControlPositionsAfterHScroll(ComponentList.HScrollPos)
                         SplitContainerMain.Panel1.Controls(String.Concat("btnFilter_", ComponentList.Columns(e.ColumnIndex).Text)).Hide()
                     ElseIf Me.filterBtnControls.Count <> 0 Then
                         CType(filterBtnControls(e.ColumnIndex), System.Windows.Forms.Button).Hide()
@@ -210,7 +198,7 @@ Partial Public Class frmMain
                     If SplitContainerMain.Panel1.Controls.ContainsKey(String.Concat("btnFilter_", ComponentList.Columns(e.ColumnIndex).Text)) Then
                         If SplitContainerMain.Panel1.Controls(String.Concat("btnFilter_", ComponentList.Columns(e.ColumnIndex).Text)).Enabled Then
                             If SplitContainerMain.Panel1.Controls.ContainsKey(String.Concat("cbFilter_", ComponentList.Columns(e.ColumnIndex).Text)) Then
-                                SplitContainerMain.Panel1.Controls(String.Concat("cbFilter_", ComponentList.Columns(e.ColumnIndex).Text)).Width = CType(widthCount - 25, Integer)
+                                SplitContainerMain.Panel1.Controls(String.Concat("cbFilter_", ComponentList.Columns(e.ColumnIndex).Text)).Width = widthCount - 25
                                 SplitContainerMain.Panel1.Controls(String.Concat("cbFilter_", ComponentList.Columns(e.ColumnIndex).Text)).Refresh()
                                 SplitContainerMain.Panel1.Controls(String.Concat("cbFilter_", ComponentList.Columns(e.ColumnIndex).Text)).Hide()
                             ElseIf Me.cbBoxControls.Count <> 0 Then
@@ -218,23 +206,21 @@ Partial Public Class frmMain
                             End If
 
                             If SplitContainerMain.Panel1.Controls.ContainsKey(String.Concat("btnClearFilter_", ComponentList.Columns(e.ColumnIndex).Text)) Then
-                                hScrollPos = ComponentList.HScrollPos
-                                SetFilterControlPositionsAfterHScroll(hScrollPos)
+                                SetFilterControlPositionsAfterHScroll(ComponentList.HScrollPos)
                                 SplitContainerMain.Panel1.Controls(String.Concat("btnClearFilter_", ComponentList.Columns(e.ColumnIndex).Text)).Hide()
                             ElseIf Me.clearFilterBtnControls.Count <> 0 Then
                                 CType(clearFilterBtnControls(e.ColumnIndex), System.Windows.Forms.Button).Hide()
                             End If
 
                             If SplitContainerMain.Panel1.Controls.ContainsKey(String.Concat("btnFilter_", ComponentList.Columns(e.ColumnIndex).Text)) Then
-                                hScrollPos = ComponentList.HScrollPos
-                                SetFilterControlPositionsAfterHScroll(hScrollPos)
+                                SetFilterControlPositionsAfterHScroll(ComponentList.HScrollPos)
                                 SplitContainerMain.Panel1.Controls(String.Concat("btnFilter_", ComponentList.Columns(e.ColumnIndex).Text)).Show()
                             ElseIf Me.filterBtnControls.Count <> 0 Then
                                 CType(filterBtnControls(e.ColumnIndex), System.Windows.Forms.Button).Show()
                             End If
                         Else
                             If SplitContainerMain.Panel1.Controls.ContainsKey(String.Concat("cbFilter_", ComponentList.Columns(e.ColumnIndex).Text)) Then
-                                SplitContainerMain.Panel1.Controls(String.Concat("cbFilter_", ComponentList.Columns(e.ColumnIndex).Text)).Width = CType(widthCount - 25, Integer)
+                                SplitContainerMain.Panel1.Controls(String.Concat("cbFilter_", ComponentList.Columns(e.ColumnIndex).Text)).Width = widthCount - 25
                                 SplitContainerMain.Panel1.Controls(String.Concat("cbFilter_", ComponentList.Columns(e.ColumnIndex).Text)).Refresh()
                                 SplitContainerMain.Panel1.Controls(String.Concat("cbFilter_", ComponentList.Columns(e.ColumnIndex).Text)).Show()
                             ElseIf Me.cbBoxControls.Count <> 0 Then
@@ -242,16 +228,14 @@ Partial Public Class frmMain
                             End If
 
                             If SplitContainerMain.Panel1.Controls.ContainsKey(String.Concat("btnClearFilter_", ComponentList.Columns(e.ColumnIndex).Text)) Then
-                                hScrollPos = ComponentList.HScrollPos
-                                SetFilterControlPositionsAfterHScroll(hScrollPos)
+                                SetFilterControlPositionsAfterHScroll(ComponentList.HScrollPos)
                                 SplitContainerMain.Panel1.Controls(String.Concat("btnClearFilter_", ComponentList.Columns(e.ColumnIndex).Text)).Show()
                             ElseIf Me.clearFilterBtnControls.Count <> 0 Then
                                 CType(clearFilterBtnControls(e.ColumnIndex), System.Windows.Forms.Button).Show()
                             End If
 
                             If SplitContainerMain.Panel1.Controls.ContainsKey(String.Concat("btnFilter_", ComponentList.Columns(e.ColumnIndex).Text)) Then
-                                hScrollPos = ComponentList.HScrollPos
-                                SetFilterControlPositionsAfterHScroll(hScrollPos)
+                                SetFilterControlPositionsAfterHScroll(ComponentList.HScrollPos)
                                 SplitContainerMain.Panel1.Controls(String.Concat("btnFilter_", ComponentList.Columns(e.ColumnIndex).Text)).Hide()
                             ElseIf Me.filterBtnControls.Count <> 0 Then
                                 CType(filterBtnControls(e.ColumnIndex), System.Windows.Forms.Button).Hide()
@@ -271,22 +255,19 @@ Partial Public Class frmMain
                         ' states as the resized column, but their combo width is left unchanged.
                         If ComponentList.Columns(u).Width < 40 Then
                             If SplitContainerMain.Panel1.Controls.ContainsKey(String.Concat("cbFilter_", ComponentList.Columns(u).Text)) Then
-                                hScrollPos = ComponentList.HScrollPos
-                                SetFilterControlPositionsAfterHScroll(hScrollPos)
+                                SetFilterControlPositionsAfterHScroll(ComponentList.HScrollPos)
                                 SplitContainerMain.Panel1.Controls(String.Concat("cbFilter_", ComponentList.Columns(u).Text)).Hide()
                             ElseIf Me.cbBoxControls.Count <> 0 Then
                                 CType(cbBoxControls(u), System.Windows.Forms.ComboBox).Hide()
                             End If
                             If SplitContainerMain.Panel1.Controls.ContainsKey(String.Concat("btnClearFilter_", ComponentList.Columns(u).Text)) Then
-                                hScrollPos = ComponentList.HScrollPos
-                                SetFilterControlPositionsAfterHScroll(hScrollPos)
+                                SetFilterControlPositionsAfterHScroll(ComponentList.HScrollPos)
                                 SplitContainerMain.Panel1.Controls(String.Concat("btnClearFilter_", ComponentList.Columns(u).Text)).Hide()
                             ElseIf Me.clearFilterBtnControls.Count <> 0 Then
                                 CType(clearFilterBtnControls(u), System.Windows.Forms.Button).Hide()
                             End If
                             If SplitContainerMain.Panel1.Controls.ContainsKey(String.Concat("btnFilter_", ComponentList.Columns(u).Text)) Then
-                                hScrollPos = ComponentList.HScrollPos
-                                SetFilterControlPositionsAfterHScroll(hScrollPos)
+                                SetFilterControlPositionsAfterHScroll(ComponentList.HScrollPos)
                                 SplitContainerMain.Panel1.Controls(String.Concat("btnFilter_", ComponentList.Columns(u).Text)).Hide()
                             ElseIf Me.filterBtnControls.Count <> 0 Then
                                 CType(filterBtnControls(u), System.Windows.Forms.Button).Hide()
@@ -294,44 +275,38 @@ Partial Public Class frmMain
                         ElseIf SplitContainerMain.Panel1.Controls.ContainsKey(String.Concat("btnFilter_", ComponentList.Columns(u).Text)) Then
                             If SplitContainerMain.Panel1.Controls(String.Concat("btnFilter_", ComponentList.Columns(u).Text)).Enabled Then
                                 If SplitContainerMain.Panel1.Controls.ContainsKey(String.Concat("cbFilter_", ComponentList.Columns(u).Text)) Then
-                                    hScrollPos = ComponentList.HScrollPos
-                                    SetFilterControlPositionsAfterHScroll(hScrollPos)
+                                    SetFilterControlPositionsAfterHScroll(ComponentList.HScrollPos)
                                     SplitContainerMain.Panel1.Controls(String.Concat("cbFilter_", ComponentList.Columns(u).Text)).Hide()
                                 ElseIf Me.cbBoxControls.Count <> 0 Then
                                     CType(cbBoxControls(u), System.Windows.Forms.ComboBox).Hide()
                                 End If
                                 If SplitContainerMain.Panel1.Controls.ContainsKey(String.Concat("btnClearFilter_", ComponentList.Columns(u).Text)) Then
-                                    hScrollPos = ComponentList.HScrollPos
-                                    SetFilterControlPositionsAfterHScroll(hScrollPos)
+                                    SetFilterControlPositionsAfterHScroll(ComponentList.HScrollPos)
                                     SplitContainerMain.Panel1.Controls(String.Concat("btnClearFilter_", ComponentList.Columns(u).Text)).Hide()
                                 ElseIf Me.clearFilterBtnControls.Count <> 0 Then
                                     CType(clearFilterBtnControls(u), System.Windows.Forms.Button).Hide()
                                 End If
                                 If SplitContainerMain.Panel1.Controls.ContainsKey(String.Concat("btnFilter_", ComponentList.Columns(u).Text)) Then
-                                    hScrollPos = ComponentList.HScrollPos
-                                    SetFilterControlPositionsAfterHScroll(hScrollPos)
+                                    SetFilterControlPositionsAfterHScroll(ComponentList.HScrollPos)
                                     SplitContainerMain.Panel1.Controls(String.Concat("btnFilter_", ComponentList.Columns(u).Text)).Show()
                                 ElseIf Me.filterBtnControls.Count <> 0 Then
                                     CType(filterBtnControls(u), System.Windows.Forms.Button).Show()
                                 End If
                             Else
                                 If SplitContainerMain.Panel1.Controls.ContainsKey(String.Concat("cbFilter_", ComponentList.Columns(u).Text)) Then
-                                    hScrollPos = ComponentList.HScrollPos
-                                    SetFilterControlPositionsAfterHScroll(hScrollPos)
+                                    SetFilterControlPositionsAfterHScroll(ComponentList.HScrollPos)
                                     SplitContainerMain.Panel1.Controls(String.Concat("cbFilter_", ComponentList.Columns(u).Text)).Show()
                                 ElseIf Me.cbBoxControls.Count <> 0 Then
                                     CType(cbBoxControls(u), System.Windows.Forms.ComboBox).Show()
                                 End If
                                 If SplitContainerMain.Panel1.Controls.ContainsKey(String.Concat("btnClearFilter_", ComponentList.Columns(u).Text)) Then
-                                    hScrollPos = ComponentList.HScrollPos
-                                    SetFilterControlPositionsAfterHScroll(hScrollPos)
+                                    SetFilterControlPositionsAfterHScroll(ComponentList.HScrollPos)
                                     SplitContainerMain.Panel1.Controls(String.Concat("btnClearFilter_", ComponentList.Columns(u).Text)).Show()
                                 ElseIf Me.clearFilterBtnControls.Count <> 0 Then
                                     CType(clearFilterBtnControls(u), System.Windows.Forms.Button).Show()
                                 End If
                                 If SplitContainerMain.Panel1.Controls.ContainsKey(String.Concat("btnFilter_", ComponentList.Columns(u).Text)) Then
-                                    hScrollPos = ComponentList.HScrollPos
-                                    SetFilterControlPositionsAfterHScroll(hScrollPos)
+                                    SetFilterControlPositionsAfterHScroll(ComponentList.HScrollPos)
                                     SplitContainerMain.Panel1.Controls(String.Concat("btnFilter_", ComponentList.Columns(u).Text)).Hide()
                                 ElseIf Me.filterBtnControls.Count <> 0 Then
                                     CType(filterBtnControls(u), System.Windows.Forms.Button).Hide()

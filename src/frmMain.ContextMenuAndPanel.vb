@@ -100,7 +100,7 @@ Partial Public Class frmMain
             objFind.ShowDialog()
 
         Catch ex As Exception
-            MessageBox.Show(ex.Message.ToString)
+            MessageBox.Show(ex.Message)
         End Try
 
     End Sub
@@ -471,9 +471,7 @@ Partial Public Class frmMain
     End Sub
 
     Private Sub PositionFilterControlsAccordingToHScrollBar()
-        Dim intHscrollbarPos As Integer = 0
-        intHscrollbarPos = ComponentList.HScrollPos
-        SetFilterControlPositionsAfterHScroll(intHscrollbarPos)
+        SetFilterControlPositionsAfterHScroll(ComponentList.HScrollPos)
 
         ' The button is raised after repositioning so the moved filter controls do not cover it.
         btnAddNewPropertyColumn.BringToFront()

@@ -168,10 +168,7 @@ Partial Public Class frmMain
 
 
   Private Sub ComponentList_HScroll(ByVal sender As Object, ByVal e As System.EventArgs) Handles ComponentList.HScroll
-    Dim scrollPos As Integer = 0
-    scrollPos = ComponentList.HScrollPos
-
-    SetFilterControlPositionsAfterHScroll(scrollPos)
+    SetFilterControlPositionsAfterHScroll(ComponentList.HScrollPos)
     ' Keeps the add-column button above the filter controls it may overlap.
     btnAddNewPropertyColumn.BringToFront()
 
@@ -179,19 +176,13 @@ Partial Public Class frmMain
 
 
   Private Sub SplitContainerMain_Panel1_Resize(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles SplitContainerMain.Resize
-    Dim scrollPos As Integer = 0
-    scrollPos = ComponentList.HScrollPos
-
-    SetFilterControlPositionsAfterHScroll(scrollPos)
+    SetFilterControlPositionsAfterHScroll(ComponentList.HScrollPos)
     btnAddNewPropertyColumn.BringToFront()
   End Sub
 
 
   Private Sub frmMain_Resize(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Resize
-    Dim scrollPos As Integer = 0
-    scrollPos = ComponentList.HScrollPos
-
-    SetFilterControlPositionsAfterHScroll(scrollPos)
+    SetFilterControlPositionsAfterHScroll(ComponentList.HScrollPos)
     btnAddNewPropertyColumn.BringToFront()
   End Sub
 

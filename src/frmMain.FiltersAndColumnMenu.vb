@@ -17,14 +17,14 @@ Partial Public Class frmMain
                 ' Filter controls are found only by name: "cbFilter_", "btnFilter_" or
                 ' "btnClearFilter_" plus the header text. A column whose header text changes loses
                 ' its controls, and two columns with the same text share them.
-                If SplitContainerMain.Panel1.Controls.ContainsKey(("cbFilter_" & header.Text)) Then
+                If SplitContainerMain.Panel1.Controls.ContainsKey("cbFilter_" & header.Text) Then
                     ' A cleared filter disables its combo, so only enabled combos with a selection
                     ' become entries in filterList.
                     If SplitContainerMain.Panel1.Controls("cbFilter_" & header.Text).Enabled Then 'We only want to create filters if that filter method is available
-                        SplitContainerMain.Panel1.Controls(("btnFilter_" & header.Text)).SendToBack()
-                        SplitContainerMain.Panel1.Controls(("btnClearFilter_" & header.Text)).BringToFront()
+                        SplitContainerMain.Panel1.Controls("btnFilter_" & header.Text).SendToBack()
+                        SplitContainerMain.Panel1.Controls("btnClearFilter_" & header.Text).BringToFront()
 
-                        cbControl = CType(SplitContainerMain.Panel1.Controls(("cbFilter_" & header.Text)), ComboBox)
+                        cbControl = CType(SplitContainerMain.Panel1.Controls("cbFilter_" & header.Text), ComboBox)
                         If cbControl.SelectedItem IsNot Nothing Then
                             kvp = New KeyValuePair(Of String, String)(header.Text, cbControl.SelectedItem.ToString())
                             ' KeyValuePair compares by key and value, so the same column and value
@@ -287,10 +287,10 @@ Partial Public Class frmMain
             For Each header As Windows.Forms.ColumnHeader In columns
                 If ("btnFilter_" & header.Text).ToUpper.Equals(buttonName.ToUpper) Then
                     If SplitContainerMain.Panel1.Controls.ContainsKey("cbFilter_" & header.Text) Then
-                        SplitContainerMain.Panel1.Controls(("cbFilter_" & header.Text)).Enabled = True
-                        SplitContainerMain.Panel1.Controls(("cbFilter_" & header.Text)).Show()
+                        SplitContainerMain.Panel1.Controls("cbFilter_" & header.Text).Enabled = True
+                        SplitContainerMain.Panel1.Controls("cbFilter_" & header.Text).Show()
 
-                        filterCombo = CType(SplitContainerMain.Panel1.Controls(("cbFilter_" & header.Text)), Windows.Forms.ComboBox)
+                        filterCombo = CType(SplitContainerMain.Panel1.Controls("cbFilter_" & header.Text), Windows.Forms.ComboBox)
 
                         'Build a temp list of items to add filter data from
                         'List the components and add their value to the combobox items if its not a dup or a blank record
@@ -324,15 +324,14 @@ Partial Public Class frmMain
                         ' The filter button is hidden and the clear button is shown on top in its
                         ' place. ClearFilterButton_Click reverses this.
                         SplitContainerMain.Panel1.Controls("btnFilter_" & header.Text).Enabled = False
-                        SplitContainerMain.Panel1.Controls(("btnFilter_" & header.Text)).SendToBack()
-                        SplitContainerMain.Panel1.Controls(("btnFilter_" & header.Text)).Hide()
-                        SplitContainerMain.Panel1.Controls("btnFilter_" & header.Text).Enabled = False
+                        SplitContainerMain.Panel1.Controls("btnFilter_" & header.Text).SendToBack()
+                        SplitContainerMain.Panel1.Controls("btnFilter_" & header.Text).Hide()
                     End If
 
                     If SplitContainerMain.Panel1.Controls.ContainsKey("btnClearFilter_" & header.Text) Then
                         SplitContainerMain.Panel1.Controls("btnClearFilter_" & header.Text).Enabled = True
-                        SplitContainerMain.Panel1.Controls(("btnClearFilter_" & header.Text)).BringToFront()
-                        SplitContainerMain.Panel1.Controls(("btnClearFilter_" & header.Text)).Show()
+                        SplitContainerMain.Panel1.Controls("btnClearFilter_" & header.Text).BringToFront()
+                        SplitContainerMain.Panel1.Controls("btnClearFilter_" & header.Text).Show()
                     End If
 
                     'Filter only once based on a single button click
@@ -359,25 +358,24 @@ Partial Public Class frmMain
             For Each header As Windows.Forms.ColumnHeader In columns
                 If ("btnClearFilter_" & header.Text).ToUpper.Equals(buttonName.ToUpper) Then
                     If SplitContainerMain.Panel1.Controls.ContainsKey("cbFilter_" & header.Text) Then
-                        SplitContainerMain.Panel1.Controls(("cbFilter_" & header.Text)).Enabled = False
-                        SplitContainerMain.Panel1.Controls(("cbFilter_" & header.Text)).Hide()
+                        SplitContainerMain.Panel1.Controls("cbFilter_" & header.Text).Enabled = False
+                        SplitContainerMain.Panel1.Controls("cbFilter_" & header.Text).Hide()
 
                         ' Emptying the items makes the next FilterButton_Click fill the choices
                         ' again from the rows shown at that time.
-                        CType(SplitContainerMain.Panel1.Controls(("cbFilter_" & header.Text)), Windows.Forms.ComboBox).Items.Clear()
+                        CType(SplitContainerMain.Panel1.Controls("cbFilter_" & header.Text), Windows.Forms.ComboBox).Items.Clear()
                     End If
 
                     If SplitContainerMain.Panel1.Controls.ContainsKey("btnFilter_" & header.Text) Then
                         SplitContainerMain.Panel1.Controls("btnFilter_" & header.Text).Enabled = True
-                        SplitContainerMain.Panel1.Controls(("btnFilter_" & header.Text)).BringToFront()
-                        SplitContainerMain.Panel1.Controls(("btnFilter_" & header.Text)).Show()
-                        SplitContainerMain.Panel1.Controls("btnFilter_" & header.Text).Enabled = True
+                        SplitContainerMain.Panel1.Controls("btnFilter_" & header.Text).BringToFront()
+                        SplitContainerMain.Panel1.Controls("btnFilter_" & header.Text).Show()
                     End If
 
                     If SplitContainerMain.Panel1.Controls.ContainsKey("btnClearFilter_" & header.Text) Then
                         SplitContainerMain.Panel1.Controls("btnClearFilter_" & header.Text).Enabled = False
-                        SplitContainerMain.Panel1.Controls(("btnClearFilter_" & header.Text)).SendToBack()
-                        SplitContainerMain.Panel1.Controls(("btnClearFilter_" & header.Text)).Hide()
+                        SplitContainerMain.Panel1.Controls("btnClearFilter_" & header.Text).SendToBack()
+                        SplitContainerMain.Panel1.Controls("btnClearFilter_" & header.Text).Hide()
                     End If
 
                     'Filter only once based on a single button click

@@ -108,7 +108,6 @@ Partial Public Class frmMain
                                     ' the name (case-insensitive search), not only when the name
                                     ' fails to end with it.
                                     If InStr(CABName, clsOptions.Instance.CADPartExt, CompareMethod.Text) = 0 Then CABName = CABName & clsOptions.Instance.CADPartExt
-                                    If CABPath = "" Then CABPath = ""
                                     If IsNumeric(Mid(strField(0), 1, 1)) Then DeviceClass = "N" Else DeviceClass = Mid(strField(0), 1, 1)
                                     Material = "1"
                                     ' A part that FindComponent already finds is only counted as
@@ -240,7 +239,7 @@ Partial Public Class frmMain
                                         Double.TryParse(strField(13), R)
 
                                         Added = False
-                                        If ((clsOptions.Instance.IsSwXDotWorks)) Then
+                                        If (clsOptions.Instance.IsSwXDotWorks) Then
                                             ' With IsSwXDotWorks set, a row whose field 15 is
                                             ' blank is not added. Added stays False, so the row
                                             ' counts as neither imported nor existing.
@@ -279,7 +278,7 @@ Partial Public Class frmMain
                                                     For k As Integer = 0 To ComponentsPropertiesValues.Count - 1
                                                         ' Blank or whitespace-only cells are skipped and
                                                         ' write nothing.
-                                                        If ((ComponentsPropertiesValues(k).ToString.Trim().Length > 0)) Then
+                                                        If (ComponentsPropertiesValues(k).ToString.Trim().Length > 0) Then
                                                             objDatabase.AddComponentPropertyValueAsText(False, CurrentID, PropertiesList(k).Key, ComponentsPropertiesValues(k).ToString)
                                                         End If
                                                     Next
@@ -299,7 +298,7 @@ Partial Public Class frmMain
                                             If (CustomPropertiesList.Count >= CustomComponentsPropertiesValues.Count) Then
                                                 If objDatabase.FindComponent(strField(0), strField(1), strField(5), strField(9), CurrentID, ver, "") Then
                                                     For k As Integer = 0 To CustomComponentsPropertiesValues.Count - 1
-                                                        If ((CustomComponentsPropertiesValues(k).ToString.Trim().Length > 0)) Then
+                                                        If (CustomComponentsPropertiesValues(k).ToString.Trim().Length > 0) Then
                                                             objDatabase.AddCustomPropertyValueAsText(False, CurrentID, CustomPropertiesList(k).Key, CustomComponentsPropertiesValues(k).ToString)
                                                         End If
                                                     Next
@@ -314,7 +313,7 @@ Partial Public Class frmMain
                                     ' A blank line splits into one empty field and lands here too.
                                     ' Answering No returns False without the summary message. Yes
                                     ' goes on, and the line still counts in ImportLines.
-                                    If MessageBoxEx.Show(langStr(350, strRecord.ToString), AppName, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.No Then Exit Function
+                                    If MessageBoxEx.Show(langStr(350, strRecord), AppName, MessageBoxButtons.YesNo, MessageBoxIcon.Question) = Windows.Forms.DialogResult.No Then Exit Function
                             End Select
                             ' Counts every line read, whether it was imported, already present,
                             ' refused by the swDocID check, or kept past the prompt.
@@ -498,8 +497,8 @@ Partial Public Class frmMain
                 ' column. Numbers use the current culture's format, and CByte throws for values
                 ' above 255, which ends the export in the Catch.
                 OutputString = dbComponents(i).Name & FieldSeparator & dbComponents(i).PartNumber & FieldSeparator & dbComponents(i).ShortPath & FieldSeparator & dbComponents(i).FileName & FieldSeparator & dbComponents(i).CADConfig & FieldSeparator & (dbComponents(i).Height / 1000).ToString & FieldSeparator & dbComponents(i).Orientation.ToString & FieldSeparator & _
-                               dbComponents(i).RefDesPrefix & FieldSeparator & CByte(dbComponents(i).Type) & FieldSeparator & CByte(dbComponents(i).CADSystem) & FieldSeparator & CType(dbComponents(i).Shape, clsLocation).Xpos.ToString & FieldSeparator & CType(dbComponents(i).Shape, clsLocation).Ypos.ToString & FieldSeparator & _
-                               CType(dbComponents(i).Shape, clsLocation).Rotation.ToString & FieldSeparator & CType(dbComponents(i).Shape, clsLocation).Zpos.ToString & FieldSeparator & dbComponents(i).DeviceClass
+                               dbComponents(i).RefDesPrefix & FieldSeparator & CByte(dbComponents(i).Type) & FieldSeparator & CByte(dbComponents(i).CADSystem) & FieldSeparator & dbComponents(i).Shape.Xpos.ToString & FieldSeparator & dbComponents(i).Shape.Ypos.ToString & FieldSeparator & _
+                               dbComponents(i).Shape.Rotation.ToString & FieldSeparator & dbComponents(i).Shape.Zpos.ToString & FieldSeparator & dbComponents(i).DeviceClass
 
                 'Export swDocID only if swXDotWorksID extension exists
                 If (clsOptions.Instance.IsSwXDotWorks) Then
@@ -524,7 +523,7 @@ Partial Public Class frmMain
                     For k As Integer = 0 To CustomPropertiesList.Count - 1
                         ' Custom values are looked up by the property's Value, not by its Key as
                         ' the built-in values are.
-                        OutputString = OutputString & FieldSeparator & GetUpdatedValueForSubitem(CustomPropertiesList(k).Value, (dbComponents(i).ID)) 'Export component CustomPropertiesValues
+                        OutputString = OutputString & FieldSeparator & GetUpdatedValueForSubitem(CustomPropertiesList(k).Value, dbComponents(i).ID) 'Export component CustomPropertiesValues
                     Next
                 End If
 

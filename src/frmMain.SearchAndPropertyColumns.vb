@@ -80,7 +80,7 @@ Partial Public Class frmMain
                 End If
             End If
         Catch ex As Exception
-            MessageBox.Show(ex.Message.ToString)
+            MessageBox.Show(ex.Message)
         Finally
             componentsSearchBox.Enabled = True
             If searchBoxHadFocus Then componentsSearchBox.Focus()
@@ -99,7 +99,7 @@ Partial Public Class frmMain
             PictureSearch.Show()
             ComponentList_SelectedIndexChanged(sender, e)
         Catch ex As Exception
-            MessageBox.Show(ex.Message.ToString)
+            MessageBox.Show(ex.Message)
         Finally
             componentsSearchBox.Enabled = True
             ' The Focus call above finds the box disabled, so the focus is given here.
@@ -160,7 +160,7 @@ Partial Public Class frmMain
             End If
 
         Catch ex As Exception
-            MessageBox.Show(ex.Message.ToString())
+            MessageBox.Show(ex.Message)
         End Try
     End Sub
 
@@ -355,7 +355,6 @@ Partial Public Class frmMain
 
             If arrPropertyArray IsNot Nothing Then
                 For Each propertyArrayItem As String In arrPropertyArray
-                    bValue = False
                     bValue = iniFileObj.IniReadBooleanValue(clsLanguage.langStr(2164), propertyArrayItem)
                     If bValue.Equals(True) Then
                         addColumn = New ColumnHeader()
@@ -382,7 +381,6 @@ Partial Public Class frmMain
             propertyTable = objDatabase.GetAllCustomProperties()
             If propertyTable IsNot Nothing Then
                 For Each kvp In propertyTable
-                    bValue = False
                     bValue = iniFileObj.IniReadBooleanValue(clsLanguage.langStr(2164), kvp.Value)
                     If bValue.Equals(True) Then
                         addColumn = New ColumnHeader()
@@ -547,7 +545,6 @@ Partial Public Class frmMain
                         If kvp.Value.Equals(colName) Then
                             propertyFound = True
                             propertyId = kvp.Key
-                            kvp.Value.ToString()
                             Exit For
                         End If
                     Next
@@ -566,7 +563,6 @@ Partial Public Class frmMain
                         For Each kvp In customPropertyTable
                             If kvp.Value.Equals(colName) Then
                                 propertyId = kvp.Key
-                                kvp.Value.ToString()
                                 Exit For
                             End If
                         Next

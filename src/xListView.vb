@@ -34,20 +34,20 @@ Public Class xListView
   Public Property HScrollPos() As Integer
     Get
       ' The value is subtracted from pixel positions, so it is used as a pixel offset.
-      Return GetScrollPos((Me.Handle), SB_HORZ)
+      Return GetScrollPos(Me.Handle, SB_HORZ)
     End Get
     Set(ByVal Value As Integer)
-      SetScrollPos((Me.Handle), SB_HORZ, Value, True)
+      SetScrollPos(Me.Handle, SB_HORZ, Value, True)
     End Set
   End Property
 
   'Receive and Set the Vertical Scroll Position of the ListView
   Public Property VScrollPos() As Integer
     Get
-      Return GetScrollPos((Me.Handle), SB_VERT)
+      Return GetScrollPos(Me.Handle, SB_VERT)
     End Get
     Set(ByVal Value As Integer)
-      SetScrollPos((Me.Handle), SB_VERT, Value, True)
+      SetScrollPos(Me.Handle, SB_VERT, Value, True)
     End Set
   End Property
 
