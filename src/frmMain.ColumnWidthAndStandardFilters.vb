@@ -16,12 +16,6 @@ Imports swCADFunc.clsSolidWorks
 Partial Public Class frmMain
     Inherits DevComponents.DotNetBar.Office2007Form
 
-#Region " Class Fields "
-#End Region
-
-#Region " Controls "
-#End Region
-
     ''' <summary>
     ''' Keeps the filter controls above the list in step with column widths. A column's controls are
     ''' found by name: "cbFilter_", "btnFilter_" or "btnClearFilter_" plus the header text. When no

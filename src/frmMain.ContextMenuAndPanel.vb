@@ -1,10 +1,6 @@
 Partial Public Class frmMain
     Inherits DevComponents.DotNetBar.Office2007Form
 
-#Region "Declarations ----------------------------------------------------------------------------"
-
-#End Region 'Declarations
-
 #Region "Context menu handling -------------------------------------------------------------------"
 
     Private Sub ShowContextMenuOnListView(ByRef lv As xListView)

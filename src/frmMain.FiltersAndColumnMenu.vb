@@ -156,14 +156,9 @@ Partial Public Class frmMain
                     Next
                 End If
 
-                ' An empty result clears the rows, and BuildCustomPropertiesFilteredComponentList
-                ' then sets the menus, count label, title and panel for an empty list.
-                If filteredList Is Nothing Or filteredList.Count = 0 Then
-                    ComponentList.Items.Clear()
-                    BuildCustomPropertiesFilteredComponentList(filteredList)
-                Else
-                    BuildCustomPropertiesFilteredComponentList(filteredList)
-                End If
+                ' An empty result goes through the same call, which then sets the menus, count
+                ' label, title and panel for an empty list.
+                BuildCustomPropertiesFilteredComponentList(filteredList)
             Else
                 'Otherwise add all items to the list view - when it is cleared and unfiltered
                 If filterList Is Nothing Or filterList.Count = 0 Then
@@ -528,11 +523,9 @@ Partial Public Class frmMain
                     ' its current name is rejected as a duplicate.
                     If col.Text.ToUpper.Equals(newCol.Text.ToUpper) Then
                         alreadyAdded = True
-                        ' Jump works as Exit For once a match is found.
-                        GoTo Jump
+                        Exit For
                     End If
                 Next
-Jump:
                 If alreadyAdded Then
                     sameColumnNameMsg = sameColumnNameMsg.Replace("%1", newCol.Text)
                     MessageBox.Show(sameColumnNameMsg)

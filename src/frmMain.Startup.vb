@@ -22,15 +22,19 @@ Partial Public Class frmMain
     Dim filteredComponentList As New ListView
     Dim copyOfComponentList As New ListView
 
+    ' Array lists to hold the arrays of combo box and filter button controls
     Dim cbBoxControls As New ArrayList
     Dim filterBtnControls As New ArrayList
     Dim clearFilterBtnControls As New ArrayList
 
+    ' This is to hold the instance of the clsLibrary class
     Dim objDatabase As clsLibrary = clsLibrary.Instance
 
     Dim SortAscending As Boolean = True
+    ' Global for application name
     Dim AppName As String = "" 'the app name is held on every form so that it can be updated
 
+    ' Resource manager for the list's icons
     Private rm As Resources.ResourceManager = New Resources.ResourceManager("cwlibrary.resImages", System.Reflection.Assembly.GetExecutingAssembly())
     '==================================================================================================
 
@@ -238,7 +242,7 @@ Partial Public Class frmMain
                 'inch    
                 ComponentList.Columns(4).Text = langStr(337) & " (INCH)" 'Size(inch)
             Case Else
-                ScaleFactor = 1
+                ScaleFactor = UnitsMM
                 'mm
                 ComponentList.Columns(4).Text = langStr(337) & " (" & langStr(1014) & ")" 'Size(mm)
         End Select

@@ -25,13 +25,8 @@ Partial Public Class frmMain
     Private filterToolTip As ToolTip
     Private lvItemClone As ListViewItem
 
-    ' This is the name of the text file that is used for import and export
+    ' This is the name of the filter combo that keeps all its choices while the others are narrowed
     Private baseFilterName As String
-
-    ' Array lists to hold the arrays of combo box and filter button controls
-
-
-    ' This is to hold the instance of the clsLibrary class
 
     ' This is to instantiate the edited component
     Private objEditedComponent As cwUDTDEF.clsComponent
@@ -40,12 +35,11 @@ Partial Public Class frmMain
     Private objComponentsFromDatabase() As cwUDTDEF.clsComponent ' An object array of components
 
     ''' <summary>
-    ''' SortingColumn is Nothing and SortAscending is False until a sort first sets them.
+    ''' SortingColumn is Nothing until a sort first sets it.
     ''' </summary>
     Private SortingColumn As ColumnHeader
 
     Private AddMode As Boolean, EditMode As Boolean
-    ' Global for application name
 
     ''' <summary>
     ''' ScaleFactor is 0.0 until it is assigned.
@@ -60,8 +54,6 @@ Partial Public Class frmMain
     Const UnitsInch As Double = 25.4
 
     Dim firstSelectedListViewItem As System.Windows.Forms.ListViewItem
-
-    ' Resource manager to handle StringTable 
 
     ''' <summary>
     ''' These dialog form references stay Nothing until an instance is assigned.
