@@ -11,7 +11,7 @@ Partial Public Class frmMain
 
 #Region "Component Library"
 
-    Private Sub componentLibrary_TextChanged(ByVal sender As Object, ByVal e As EventArgs) Handles componentsSearchBox.TextChanged
+    Private Sub componentsSearchBox_TextChanged(ByVal sender As Object, ByVal e As EventArgs) Handles componentsSearchBox.TextChanged
         Dim objFilteredComponent As ListViewItem
         Dim searchText As String = componentsSearchBox.Text
         Dim searchBoxHadFocus As Boolean = componentsSearchBox.Focused

@@ -249,7 +249,7 @@ Partial Public Class frmMain
 
     End Sub
 
-    Private Sub frmLibrary_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Shown
+    Private Sub frmMain_Shown(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Shown
         '----------------------------------------------------------------------------------
         Application.DoEvents()
         ' After a database move the library is set up again and the path check is skipped.
