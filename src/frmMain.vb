@@ -108,20 +108,20 @@ Partial Public Class frmMain
 #Region "Component list and panel"
 
     ''' <summary>
-    ''' Fills one row from a component: Name, PartNumber, DeviceClass, the height as the component
-    ''' holds it, the height in display units, then each added column by its heading. The icon is
+    ''' Fills one row from a component, each column by which column it is, wherever it stands: the
+    ''' designer's five columns with Name, PartNumber, DeviceClass, the height as the component holds
+    ''' it and the height in display units, any other column by its heading. The icon is
     ''' electrical (0-3) or mechanical (4-7): normal, model file missing (only when checkPaths),
     ''' no model file at all.
     ''' </summary>
     Private Sub RefreshComponentListItem(ByVal item As ListViewItem, ByVal component As cwUDTDEF.clsComponent, ByVal checkPaths As Boolean)
+        Dim standardColumns() As ColumnHeader = {ColumnHeader1, ColumnHeader2, ColumnHeader3, ColumnHeader4, ColumnHeader5}
+        Dim standardValues() As String = {component.Name, component.PartNumber, component.DeviceClass, component.Height.ToString, (component.Height / 1000 / ScaleFactor).ToString}
         item.SubItems.Clear()
-        item.Text = component.Name
-        item.SubItems.Add(component.PartNumber)
-        item.SubItems.Add(component.DeviceClass)
-        item.SubItems.Add(component.Height.ToString)
-        item.SubItems.Add((component.Height / 1000 / ScaleFactor).ToString)
-        For column As Integer = 5 To ComponentList.Columns.Count - 1
-            item.SubItems.Add(GetUpdatedValueForSubitem(ComponentList.Columns(column).Text, CInt(component.ID)))
+        For column As Integer = 0 To ComponentList.Columns.Count - 1
+            Dim standard As Integer = Array.IndexOf(standardColumns, ComponentList.Columns(column))
+            Dim value As String = If(standard >= 0, standardValues(standard), GetUpdatedValueForSubitem(ComponentList.Columns(column).Text, CInt(component.ID)))
+            If column = 0 Then item.Text = value Else item.SubItems.Add(value)
         Next
         item.Tag = component.ID
 

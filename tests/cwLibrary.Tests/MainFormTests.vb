@@ -436,6 +436,17 @@ Public Class MainFormTests
         RightClickHeading("Alt" & u)
         Menu("mnuColHeaderRemove")
         Assert.DoesNotContain("Alt" & u, List.Columns.Cast(Of ColumnHeader).Select(Function(c) c.Text))
+
+        ' A standard column changed or removed leaves every other column its own value.
+        RightClickHeading(langStr(2125))
+        UI.Answer(ChooseColumn("Col" & u))
+        Menu("mnuColHeaderChange")
+        row = List.Items.Cast(Of ListViewItem).First(Function(i) i.Text = "C1" & u)
+        Assert.Equal("v1", row.SubItems(List.Columns.Cast(Of ColumnHeader).First(Function(c) c.Text = "Col" & u).Index).Text)
+        RightClickHeading("Col" & u)
+        Menu("mnuColHeaderRemove")
+        row = List.Items.Cast(Of ListViewItem).First(Function(i) i.Text = "C1" & u)
+        Assert.Equal(Stored("C1" & u).Height.ToString, row.SubItems(List.Columns.Cast(Of ColumnHeader).First(Function(c) c.Text = langStr(337)).Index).Text)
     End Sub
 
     Private Function NewProperty(ByVal name As String, ByVal value As String, ByVal toAll As Boolean) As Action(Of Form)
