@@ -49,6 +49,12 @@ Public Class MainFormTests
         Return List.Items.Cast(Of ListViewItem).Select(Function(i) i.Text).ToList()
     End Function
 
+    ''' <summary>The text the row named name shows under the heading.</summary>
+    Private Function Cell(ByVal name As String, ByVal heading As String) As String
+        Dim row As ListViewItem = List.Items.Cast(Of ListViewItem).First(Function(i) i.Text = name)
+        Return row.SubItems(List.Columns.Cast(Of ColumnHeader).First(Function(c) c.Text = heading).Index).Text
+    End Function
+
     Private Function Panel(Of T As Control)(ByVal name As String) As T
         Return UI.Find(Of T)(Ctl(Of Control)("ctlComponent"), Function(c) c.Name = name)
     End Function
@@ -423,14 +429,12 @@ Public Class MainFormTests
         Ctl(Of Button)("btnAddNewPropertyColumn").PerformClick()
         form.Dispose()
         form = UI.OpenMain()
-        Dim row As ListViewItem = List.Items.Cast(Of ListViewItem).First(Function(i) i.Text = "C1" & u)
-        Assert.Equal("v1", row.SubItems(List.Columns.Cast(Of ColumnHeader).First(Function(c) c.Text = "Col" & u).Index).Text)
+        Assert.Equal("v1", Cell("C1" & u, "Col" & u))
 
         RightClickHeading("Col" & u)
         UI.Answer(ChooseColumn("Alt" & u))
         Menu("mnuColHeaderChange")
-        row = List.Items.Cast(Of ListViewItem).First(Function(i) i.Text = "C1" & u)
-        Assert.Equal("v2", row.SubItems(List.Columns.Cast(Of ColumnHeader).First(Function(c) c.Text = "Alt" & u).Index).Text)
+        Assert.Equal("v2", Cell("C1" & u, "Alt" & u))
         Assert.DoesNotContain("Col" & u, List.Columns.Cast(Of ColumnHeader).Select(Function(c) c.Text))
 
         RightClickHeading("Alt" & u)
@@ -441,12 +445,10 @@ Public Class MainFormTests
         RightClickHeading(langStr(2125))
         UI.Answer(ChooseColumn("Col" & u))
         Menu("mnuColHeaderChange")
-        row = List.Items.Cast(Of ListViewItem).First(Function(i) i.Text = "C1" & u)
-        Assert.Equal("v1", row.SubItems(List.Columns.Cast(Of ColumnHeader).First(Function(c) c.Text = "Col" & u).Index).Text)
+        Assert.Equal("v1", Cell("C1" & u, "Col" & u))
         RightClickHeading("Col" & u)
         Menu("mnuColHeaderRemove")
-        row = List.Items.Cast(Of ListViewItem).First(Function(i) i.Text = "C1" & u)
-        Assert.Equal(Stored("C1" & u).Height.ToString, row.SubItems(List.Columns.Cast(Of ColumnHeader).First(Function(c) c.Text = langStr(337)).Index).Text)
+        Assert.Equal(Stored("C1" & u).Height.ToString, Cell("C1" & u, langStr(337)))
     End Sub
 
     Private Function NewProperty(ByVal name As String, ByVal value As String, ByVal toAll As Boolean) As Action(Of Form)
